@@ -23,7 +23,7 @@ Public Class Cls_remote
                 serverStream.Flush()
                 'Receive Code
                 Dim inStream(100000) As Byte
-                serverStream.Read(inStream, 0, ClientSocket.ReceiveBufferSize)
+                serverStream.Read(inStream, 0, Math.Min(inStream.Length, ClientSocket.ReceiveBufferSize))
                 ReceivedData = System.Text.Encoding.ASCII.GetString(inStream, 0, inStream.Length)
                 lbl.Text = ReceivedData
             Catch ex As Exception
@@ -41,7 +41,7 @@ Public Class Cls_remote
                 serverStream.Write(Reply, 0, Reply.Length)          'Sending the text
                 serverStream.Flush()
                 Dim inStream(100000) As Byte
-                serverStream.Read(inStream, 0, ClientSocket.ReceiveBufferSize)
+                serverStream.Read(inStream, 0, Math.Min(inStream.Length, ClientSocket.ReceiveBufferSize))
                 ReceivedData = System.Text.Encoding.ASCII.GetString(inStream, 0, inStream.Length)
             Catch ex As Exception
 
