@@ -41,7 +41,7 @@ Partial Public Class ClsHwCom
         req.value = New Byte(4) {}
 
         Select Case paa.VarType
-            Case en_CfgVarType.PIC_VAR_SCAL
+            Case en_CfgVarType.FRM_VAR_TP_SCALE
                 datalen = 6
                 mycmd.msgType = en_CFG_MsgType.MSG_CFG_PAR_STC_SET_REQ
                 mycmd.msgLen = CByte(4 + datalen + 3) ' hdr lenb typed csb2 csb1
@@ -56,7 +56,7 @@ Partial Public Class ClsHwCom
                 req.value(4) = (paa.Val_Var_Scal.off >> 0) And &HFF
                 req.value(5) = (paa.Val_Var_Scal.off >> 8) And &HFF
 
-            Case en_CfgVarType.PIC_VAR_LINFNC
+            Case en_CfgVarType.FRM_VAR_TP_LIN_FNCT
                 ' Indices 0 to 41 are filled, so stc_Frm_Var_LinFnc_SIZE must be at least 42 for
                 ' all of them to be sent. Active and Type get one byte each, and only their low
                 ' byte is kept. Then come the N coefficients and shifts, and then the P ones from
@@ -109,7 +109,7 @@ Partial Public Class ClsHwCom
                 req.value(41) = (paa.Val_Var_LinFnc.Pcoef.a4.Shf >> 8) And &HFF
                 '----------------------------
                 '--- Version B
-            Case en_CfgVarType.PIC_VAR_LINTFNC
+            Case en_CfgVarType.FRM_VAR_TP_LINT_FNCT
                 datalen = 54
                 mycmd.msgType = en_CFG_MsgType.MSG_CFG_PAR_STC_SET_REQ
                 mycmd.msgLen = CByte(4 + datalen + 3) ' hdr lenb typed csb2 csb1
@@ -148,7 +148,7 @@ Partial Public Class ClsHwCom
                     j = j + 2
                 Next
 
-            Case en_CfgVarType.PIC_VAR_VARGAIN
+            Case en_CfgVarType.FRM_VAR_TP_VAR_GAIN
                 datalen = 54
                 mycmd.msgType = en_CFG_MsgType.MSG_CFG_PAR_STC_SET_REQ
                 mycmd.msgLen = CByte(4 + datalen + 3) ' hdr lenb typed csb2 csb1
@@ -214,7 +214,7 @@ Partial Public Class ClsHwCom
                 req.value(52) = (paa.Val_Var_VarGain.Pcoef.a4.Shf >> 0) And &HFF
                 req.value(53) = (paa.Val_Var_VarGain.Pcoef.a4.Shf >> 8) And &HFF
                 '---------------------
-            Case en_CfgVarType.PIC_VAR_VARGAIN_N
+            Case en_CfgVarType.FRM_VAR_TP_VAR_GAINN
                 ' Indices 0 to 79 are filled, so stc_Frm_Var_VarGainN_SIZE must be at least 80 for
                 ' every byte to be sent. The six reference/gain fields come first. The N side
                 ' starts at offset 12 and the P side at 46. Each side is 34 bytes: curve type,
@@ -223,7 +223,7 @@ Partial Public Class ClsHwCom
                 mycmd.msgType = en_CFG_MsgType.MSG_CFG_PAR_STC_SET_REQ
                 mycmd.msgLen = CByte(4 + datalen + 3) ' hdr lenb typed csb2 csb1
                 ReDim req.value(datalen)
-                ' Same rounding as the PIC_VAR_VARGAIN fields.
+                ' Same rounding as the FRM_VAR_TP_VAR_GAIN fields.
                 req.value(0) = (CLng(paa.Val_Var_VarGainN.GLowerRef) >> 0) And &HFF
                 req.value(1) = (CLng(paa.Val_Var_VarGainN.GLowerRef) >> 8) And &HFF
                 req.value(2) = (CLng(paa.Val_Var_VarGainN.GLowerGain) >> 0) And &HFF
@@ -313,7 +313,7 @@ Partial Public Class ClsHwCom
                 mycmd.msgLen = CByte(4 + datalen + 3) ' hdr lenb typed csb2 csb1
                 ReDim req.value(datalen)
                 '--- Chaine de caractère
-            Case en_CfgVarType.STB_STRING
+            Case en_CfgVarType.FRM_VAR_TP_STRING
                 ' datalen counts the text plus one zero terminator, so an empty string sends the
                 ' terminator alone. Val_Var_String must not be Nothing, because its Length is read
                 ' first.
@@ -347,19 +347,19 @@ Partial Public Class ClsHwCom
         stcTx.head.msgHeader = LIN_MSG_HEADER
         stcTx.head.msgAddr = LIN_MSG_ADDR  'LIN
         ' The whole frame is 12 + datalen bytes: three header bytes, type (2), mycmd.msgLen (1),
-        ' ID (4), the data and two trailer bytes. For PIC_VAR_SCAL (datalen 6) that is 18.
+        ' ID (4), the data and two trailer bytes. For FRM_VAR_TP_SCALE (datalen 6) that is 18.
         ' msg_byte holds 201 bytes, so datalen must not exceed 189.
         stcTx.head.msgLen = 3 + mycmd.msgLen + 2  'LIN
 
         msg_byte(0) = stcTx.head.msgHeader
         msg_byte(1) = stcTx.head.msgAddr
-        ' Counts the bytes after this one, 9 + datalen, which is 15 for PIC_VAR_SCAL. The reply is
+        ' Counts the bytes after this one, 9 + datalen, which is 15 for FRM_VAR_TP_SCALE. The reply is
         ' read by the same rule at rx_byte(2).
         msg_byte(2) = stcTx.head.msgLen - 3
         msg_byte(3) = (mycmd.msgType >> 0) And &HFF
         msg_byte(4) = (mycmd.msgType >> 8) And &HFF
         ' mycmd.msgLen is 7 + datalen. It counts from this byte through the trailer: itself, the
-        ' four ID bytes, the data and the two trailer bytes. For PIC_VAR_SCAL that is 13.
+        ' four ID bytes, the data and the two trailer bytes. For FRM_VAR_TP_SCALE that is 13.
         msg_byte(5) = mycmd.msgLen
 
         ' In Visual Basic the shift binds tighter than And, so these lines split the type the same

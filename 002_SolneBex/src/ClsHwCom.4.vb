@@ -214,7 +214,7 @@ Partial Public Class ClsHwCom
                             Case en_CfgVarType.FRM_VAR_TP_VAR_GAINN
                                 r = stc_Frm_Var_VarGainN_SIZE
 
-                            Case en_CfgVarType.FRM_VAR_TP_PID
+                            Case en_CfgVarType.FRM_VAR_TP_VAR_PID_001
                                 r = 12
 
                             Case en_CfgVarType.FRM_VAR_TP_STRING
@@ -529,7 +529,7 @@ Partial Public Class ClsHwCom
 
                             ' For PID only the common fields are stored. The rest of the frame is
                             ' ignored, which is harmless because each frame was read whole.
-                            Case en_CfgVarType.FRM_VAR_TP_PID
+                            Case en_CfgVarType.FRM_VAR_TP_VAR_PID_001
 
                             Case en_CfgVarType.FRM_VAR_TP_STRING
                                 ' A string value uses the same length byte and trailing byte as
@@ -684,7 +684,7 @@ Partial Public Class ClsHwCom
 
             Select Case MsgType
 
-                Case en_CfgTabID.CFG_STD_PERFORMANCE_ID
+                Case en_CfgTabID.FRM_TAB_TP_CFG
 
                     'MleState Standard
                     ReDim Preserve pa(pa.Length + 8 - 1)
@@ -850,7 +850,7 @@ Partial Public Class ClsHwCom
                     pa(Np).Units = New clsHwCom_Unit(pa(Np).VarType, pa(Np).Format, pa(Np).Dec, pa(Np).Min, pa(Np).Max)
 
 
-                Case en_CfgTabID.CFG_PAR_APPL_ID
+                Case en_CfgTabID.FRM_TAB_TP_CALIB
                     'ParAppl
                     ReDim Preserve pa(pa.Length + 3 - 1)
 
@@ -908,7 +908,7 @@ Partial Public Class ClsHwCom
 
 
 
-                Case en_CfgTabID.CFG_MONITOR_APPL_ID
+                Case en_CfgTabID.FRM_TAB_TP_MON
 
                     'MonitorAppl
 

@@ -5,8 +5,6 @@ Imports System.IO.Ports
 
 Partial Public Class ClsHwCom
 
-    Private Const ASCII_XON As Integer = &H11I
-    Private Const ASCII_XOFF As Integer = &H13I
 
     Private Function Crc_Chk(ByVal Buf() As Byte, ByVal len As Integer) As Boolean
         ' This is true only when byte 2 equals len + LIN_MSG_HEADER. For example, len 10 requires
@@ -48,7 +46,7 @@ Partial Public Class ClsHwCom
         Dim i As Integer
         i = offset
         Select Case CfgVar
-            Case en_CfgVarType.E_CFG_SCALE
+            Case en_CfgVarType.FRM_VAR_TP_SCALE
                 Val2 = RxBuf(i)
                 i = i + 1
                 ' Each field is a 16-bit little-endian pair, low byte first. For example,
@@ -58,7 +56,7 @@ Partial Public Class ClsHwCom
                 Val2Scal.coeff = Convert.ToInt16(RxBuf(i + 2)) << 0 Or Convert.ToInt16(RxBuf(i + 3)) << 8
                 Val2Scal.off = Convert.ToInt16(RxBuf(i + 4)) << 0 Or Convert.ToInt16(RxBuf(i + 5)) << 8
                 VarConvert = Val2Scal
-            Case en_CfgVarType.E_CFG_LINFNC
+            Case en_CfgVarType.FRM_VAR_TP_LIN_FNCT
                 Val2 = RxBuf(i)
                 i = i + 1
                 ' The 42 bytes after the leading byte match stc_Frm_Var_LinFnc_SIZE. The N side
@@ -86,7 +84,7 @@ Partial Public Class ClsHwCom
                 Val2LinFnc.Pcoef.a3.Shf = Convert.ToInt16(RxBuf(i + 38)) << 0 Or Convert.ToInt16(RxBuf(i + 39)) << 8
                 Val2LinFnc.Pcoef.a4.Shf = Convert.ToInt16(RxBuf(i + 40)) << 0 Or Convert.ToInt16(RxBuf(i + 41)) << 8
                 VarConvert = Val2LinFnc
-            Case en_CfgVarType.E_CFG_LINTFNC
+            Case en_CfgVarType.FRM_VAR_TP_LINT_FNCT
                 Val2 = RxBuf(i)
                 i = i + 1
                 ' The header is three Int16 fields taking 6 bytes, followed by Npts_p x values,
@@ -119,7 +117,7 @@ Partial Public Class ClsHwCom
                     i = i + 2
                 Next
                 VarConvert = Val2LinTfnc
-            Case en_CfgVarType.E_CFG_VarGAIN
+            Case en_CfgVarType.FRM_VAR_TP_VAR_GAIN
                 Val2 = RxBuf(i)
                 i = i + 1
                 ' The layout is 7 header fields (14 bytes), then the N coefficients, then the P
@@ -153,7 +151,7 @@ Partial Public Class ClsHwCom
                 Val2VarGain.Pcoef.a3.Shf = Convert.ToInt16(RxBuf(i + 50)) << 0 Or Convert.ToInt16(RxBuf(i + 51)) << 8
                 Val2VarGain.Pcoef.a4.Shf = Convert.ToInt16(RxBuf(i + 52)) << 0 Or Convert.ToInt16(RxBuf(i + 53)) << 8
                 VarConvert = Val2VarGain
-            Case en_CfgVarType.E_CFG_VarGainN
+            Case en_CfgVarType.FRM_VAR_TP_VAR_GAINN
                 Val2 = RxBuf(i)
                 i = i + 1
                 ' The six reference/gain fields take 12 bytes. Each side is 34 bytes: curve type,
@@ -204,10 +202,10 @@ Partial Public Class ClsHwCom
                 Val2VarGainN.PSide.Scoef.a3.Shf = Convert.ToInt16(RxBuf(i + 76)) << 0 Or Convert.ToInt16(RxBuf(i + 77)) << 8
                 Val2VarGainN.PSide.Scoef.a4.Shf = Convert.ToInt16(RxBuf(i + 78)) << 0 Or Convert.ToInt16(RxBuf(i + 79)) << 8
                 VarConvert = Val2VarGainN
-            Case en_CfgVarType.E_CFG_NOTUSED
+            Case en_CfgVarType.FRM_VAR_TP_NULL
                 ' Returns a zeroed scale structure.
                 VarConvert = Val2Scal
-            Case en_CfgVarType.E_CFG_CHAR16
+            Case en_CfgVarType.FRM_VAR_TP_STRING
                 ' The value is a length-prefixed ASCII string: one count byte followed by that
                 ' many characters. A count of 0 gives an empty string.
                 Val2 = RxBuf(i)
@@ -219,19 +217,19 @@ Partial Public Class ClsHwCom
                     i = i + 1
                 End If
                 VarConvert = Val16Str
-            Case en_CfgVarType.E_CFG_REAL32
+            Case en_CfgVarType.FRM_VAR_TP_FLOAT
                 Val4Flt = (Convert.ToSingle(RxBuf(i + 0)) << 0 Or Convert.ToSingle(RxBuf(i + 1)) << 8 Or Convert.ToSingle(RxBuf(i + 2)) << 16 Or Convert.ToSingle(RxBuf(i + 3)) << 24)
                 VarConvert = Val4Flt
-            Case en_CfgVarType.E_CFG_INT16
+            Case en_CfgVarType.FRM_VAR_TP_INT
                 ' The Int16 result is sign-extended into Val4Int, so 0xFF,0xFF gives -1 rather
                 ' than 65535.
                 Val4Int = Convert.ToInt16(RxBuf(i + 0)) << 0 Or Convert.ToInt16(RxBuf(i + 1)) << 8
                 VarConvert = Val4Int
-            Case en_CfgVarType.E_CFG_INT32
+            Case en_CfgVarType.FRM_VAR_TP_LONG
                 ' The value is four bytes, little-endian, least significant first.
                 Val4Int = Convert.ToInt32(RxBuf(i + 0) << 0) Or Convert.ToInt32(RxBuf(i + 1)) << 8 Or Convert.ToInt32(RxBuf(i + 2)) << 16 Or Convert.ToInt32(RxBuf(i + 3)) << 24
                 VarConvert = Val4Int
-            Case en_CfgVarType.E_CFG_UINT8, en_CfgVarType.E_CFG_UINT16, en_CfgVarType.E_CFG_UINT32, en_CfgVarType.E_CFG_UINT32_MIN_MAX
+            Case en_CfgVarType.FRM_VAR_TP_UCHAR, en_CfgVarType.FRM_VAR_TP_UINT, en_CfgVarType.FRM_VAR_TP_ULONG, en_CfgVarType.E_CFG_UINT32_MIN_MAX
                 ' All four unsigned types always read four bytes, so the buffer must hold four
                 ' bytes from offset even for UINT8. CInt throws OverflowException when the
                 ' unsigned result is 0x80000000 or more.
@@ -279,7 +277,7 @@ Partial Public Class ClsHwCom
         If RxLen <> 0 Then
             Try
                 Select Case TxRxMode
-                    Case en_TxRxMode.E_TXRX_BINARY
+                    Case en_TxRxMode.TXRX_LIN_PROTO
                         Nrx = 0
                         ' The first three bytes must arrive before byte 2 can be used as the
                         ' length.
@@ -295,7 +293,7 @@ Partial Public Class ClsHwCom
                         ' This is only reached when reading succeeds. After an exception, the
                         ' caller gets the requested RxLen back, not the count read.
                         RxLen = Nrx
-                    Case en_TxRxMode.E_TXRX_FORMATTED
+                    Case en_TxRxMode.RX_NO_PROTO_FIXLEN
                         Nrx = 0
                         ' Loops until exactly RxLen bytes have arrived.
                         Do Until Nrx >= RxLen

@@ -4,8 +4,6 @@ Imports System.IO
 Partial Public Class ClsHwCom
 #Region "Classe MSG"
 
-    Private Const LIN_MSG_HEADER As Integer = &H24 ''' <summary> LIN Protocol Message Header </summary>
-    Private Const LIN_MSG_ADDR As Integer = &H40   ''' <summary> LIN protocol destination ADD </summary>
 
     ''' <summary>
     ''' Sends the boot mode configuration request in LIN framing and parses the reply header. In
@@ -86,7 +84,6 @@ Partial Public Class ClsHwCom
     End Sub
 #End Region '/Classe MSG
 #Region "Calsse BootLoader"
-    Private Const PM30F_ROW_SIZE As Integer = &H20 ''' <summary> row size in WORD </summary>  
 
     Public Sub Btl_Init(ByRef MsgRich As RichTextBox)
         Dim Dev As sDevice

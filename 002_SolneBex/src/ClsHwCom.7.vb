@@ -194,6 +194,44 @@ Partial Public Class ClsHwCom
         FRM_VAR_TP_STRING       '/* uchar[150]  */
         FRM_VAR_TP_LINT_FNCT    '/* struct stc_Frm_Var_LinFnc */
         FRM_VAR_TP_VAR_GAINN    '/* struct stc_Frm_Var_VarGainN */
+        FRM_VAR_TP_SHORT = 8    '/* int16 in the low two bytes of the value */
+        FRM_VAR_TP_USHORT = 9   '/* uint16 */
+        ''' <summary>
+        ''' Names the host's code tests but no firmware table sends; their values lie outside the
+        ''' firmware's 16-bit type codes so they never match a received type.
+        ''' </summary>
+        STB_CMD = &H10000       '/* command without data (Cmd_SetPar) */
+        E_CFG_UINT32_MIN_MAX
+        VAR_TYP_PLAIN
+        VAR_TYP_BITS
+        VAR_TYP_STR
+        VAR_TYP_DEF
+        VAR_TYP_CURVE
+        VAR_TYP_NCR_UNL
+        VAR_LOCKID_PHASE_WDETACH
+        VAR_LOCKID_DIR_WDETACH
+        VAR_MTQSYNC_THRESHOLD
+        VAR_PATTERN_THRESHOLD
+        VAR_LOCKID_THRESHOLD
+        VAR_V_THRESHOLD
+        VAR_QUEUE_CLIP
+        VAR_FWUD_Q_CLIP
+        typeFLOAT
+        typeFLOATc
+        typeFLOATp
+        typeSINT
+        typeSINTc
+        typeSINTp
+        typeCHAR
+        typeCHARc
+        typeCHARp
+        BIT
+        [SBYTE]
+        UBYTE_UNIT
+        SBYTE_UNIT
+        UWORD_UNIT
+        SWORD_UNIT
+        ULONG_UNIT
     End Enum
     Public Enum en_CfgTabID
         FRM_TAB_TP_NULL
@@ -202,6 +240,19 @@ Partial Public Class ClsHwCom
         FRM_TAB_TP_MON
         FRM_TAB_TP_TRACE
         FRM_TAB_TP_STIM
+        FRM_TAB_TP_ALL = &HFF   ' mask: every table
+    End Enum
+    ''' <summary>
+    ''' Filter mask of CrlParam: the low nibble selects access levels (the row's Atrib bits), the
+    ''' high nibble the tables (the row's TabType shifted left by 4).
+    ''' </summary>
+    Public Enum Cfg_Par_TabType
+        USER = en_FRM_VAR_PWD_TP.FRM_VAR_PWD_TP_USER
+        PROD = en_FRM_VAR_PWD_TP.FRM_VAR_PWD_TP_PROD
+        FACTORY = en_FRM_VAR_PWD_TP.FRM_VAR_PWD_TP_SERV
+        DEVELOPER = en_FRM_VAR_PWD_TP.FRM_VAR_PWD_TP_PROG
+        CALIB = en_CfgTabID.FRM_TAB_TP_CALIB << 4
+        CONFIG = en_CfgTabID.FRM_TAB_TP_CFG << 4
     End Enum
     ''' <summary>
     ''' These are bit masks. ALL (&amp;H1F) also covers bits &amp;H04 and &amp;H08, which have no
@@ -247,6 +298,9 @@ Partial Public Class ClsHwCom
         G
         J
         JJ
+        Open_Port_L1
+        Rsrv_Port_L2
+        Close_Port_L3
     End Enum
     Public Enum enTypeVlvAlgo
         STANDARD
@@ -256,6 +310,9 @@ Partial Public Class ClsHwCom
         HSPEED
         SOL1
         SOL2
+        SolenoidCM1
+        SolenoidKDL
+        ValveNL
     End Enum
     ''' <summary>
     ''' Each access level is a single bit, so levels can be combined by Or into one byte.
@@ -508,6 +565,7 @@ Partial Public Class ClsHwCom
         Dim sampleOffset As UInt16
     End Structure
     Private Structure stc_CfgTraceReply
+        Dim head As stc_LIN_Head
         Dim nTrace As Byte
         Dim par As stc_CfgTraceVal
     End Structure

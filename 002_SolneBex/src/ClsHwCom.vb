@@ -261,22 +261,22 @@ Partial Public Class ClsHwCom
             Case en_CfgVarType.VAR_TYP_NCR_UNL
                 Parm.Val_Converted = "???"
 
-            Case en_CfgVarType.VAR_TYP_VAR_STR
+            Case en_CfgVarType.FRM_VAR_TP_STRING
                 Parm.Val_Converted = Parm.Val_Var_String
 
-            Case en_CfgVarType.VAR_TYP_UFLOA2
+            Case en_CfgVarType.FRM_VAR_TP_FLOAT
                 ' This value is already in units; Dec only sets how many decimals are shown.
                 Parm.Val_Converted = FormatNumber(Parm.Val, Parm.Dec, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Case en_CfgVarType.VAR_TYP_UFLOAT
+            Case en_CfgVarType.FRM_VAR_TP_UINT
                 ' The raw value is scaled by 10^Dec, so Val 1234 with Dec 2 shows 12.34 using the
                 ' current culture's separators.
                 Parm.Val_Converted = FormatNumber(Parm.Val / (10 ^ Parm.Dec), Parm.Dec, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Case en_CfgVarType.VAR_TYP_SFLOAT
+            Case en_CfgVarType.FRM_VAR_TP_INT
                 Parm.Val_Converted = FormatNumber(Parm.Val / (10 ^ Parm.Dec), Parm.Dec, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
-            Case en_CfgVarType.VAR_TYP_PERC, en_CfgVarType.VAR_TYP_PERC_UNSIG, en_CfgVarType.VAR_TYP_TEMP
+            Case en_CfgVarType.FRM_VAR_TP_LONG, en_CfgVarType.FRM_VAR_TP_ULONG, en_CfgVarType.FRM_VAR_TP_UCHAR
                 Parm.Val_Converted = FormatNumber(Parm.Val / (10 ^ Parm.Dec), Parm.Dec, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
 
-            Case en_CfgVarType.VAR_TYP_N16_LCK
+            Case en_CfgVarType.FRM_VAR_TP_SEL_UCHAR
                 If Not String.IsNullOrEmpty(Parm.Format) Then
                     Try
                         ' Format is a comma-separated list of labels indexed by Val, so "Off,On"

@@ -10,5 +10,13 @@ Public Class ClsHwComErr_EventArgs
     End Sub
     Enum enCmdErr As UInt32
         CMDERR_NAK = 0 'Fault: Warning or Error message from ECU
+        ERR_NO_PAGE_FOUND
+        ERR_NO_PAGE_EXPIRED
+        ERR__NO_PACK_IN_PAGE
+        ERR__NO_PAGE_INIT
+        ERR__NO_PACK_WAS_SKIPPED
+        ERR__NO_ILL_ADD
+        ERR__NO_PAGE_CORRUPT
+        ERR__NO_PAGE_WRITE_ERR
     End Enum
 End Class

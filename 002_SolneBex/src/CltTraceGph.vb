@@ -59,7 +59,7 @@ Public Class CltTraceGph
         Cbx_Conversion.DataSource = [Enum].GetValues(GetType(clsHwCom_Unit.DataConversion))
 
         'Lock the selection if user level is BASIC
-        If FrmMain.Ctlr_Userlevel_Main.UserLevel <= Ctlr_Userlevel.enUI_Level.BASIC Then
+        If FrmMain.Ctlr_Userlevel_Main.UserLevel <= Ctlr_Userlevel.enUI_Level.USER Then
             ' BASIC level and below get conversion index 1, locked.
             Cbx_Conversion.SelectedIndex = 1
             Cbx_Conversion.Enabled = False
@@ -450,7 +450,7 @@ Public Class CltTraceGph
         nSample = AppSet.Txb_Nsamp
         Txb_Time.Text = CStr(AppSet.Txb_Time)
         Txb_Time_check()
-        If FrmMain.Ctlr_Userlevel_Main.UserLevel <= Ctlr_Userlevel.enUI_Level.BASIC Then
+        If FrmMain.Ctlr_Userlevel_Main.UserLevel <= Ctlr_Userlevel.enUI_Level.USER Then
             Cbx_Conversion.SelectedIndex = 1
             ' Setting False before the final value makes a True always count as a change.
             Ckb_Cyclic.Checked = False
@@ -609,7 +609,7 @@ Public Class CltTraceGph
             Case Ctlr_Userlevel.enUI_Level.MANUAL
             ' BASIC forces buffered reading with 256 samples and hides the controls. Levels
             ' between BASIC and DEVELOPER leave visibility as it is.
-            Case Ctlr_Userlevel.enUI_Level.BASIC
+            Case Ctlr_Userlevel.enUI_Level.USER
                 Lbl_Nsamp.Visible = False
                 Txb_Nsamp.Visible = False
                 Ckb_ReadBuffered.Visible = False

@@ -126,21 +126,21 @@ Public Class CrlParam
             Row_object(dgw_fields_types.IDX_VAL_CONV) = e.Val_Converted
             Row_object(dgw_fields_types.IDX_VAL_UNIT) = e.Units.Unit()
             Select Case e.VarType
-                Case ClsHwCom.en_CfgVarType.ECfgVarNumericFloat
+                Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_FLOAT
                     Row_object(dgw_fields_types.IDX_VAL_RAW) = e.Val
-                Case ClsHwCom.en_CfgVarType.ECfgVarString
+                Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_STRING
                     Row_object(dgw_fields_types.IDX_VAL_RAW) = e.Val_Var_String
-                Case ClsHwCom.en_CfgVarType.ECfgVarLinFnc
+                Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LIN_FNCT
                     Row_object(dgw_fields_types.IDX_VAL_RAW) = e.Val_Var_LinFnc
-                Case ClsHwCom.en_CfgVarType.ECfgVarLinTFnc
+                Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LINT_FNCT
                     Row_object(dgw_fields_types.IDX_VAL_RAW) = e.Val_Var_LinTFnc
-                Case ClsHwCom.en_CfgVarType.ECfgVarVarGain
+                Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAIN
                     Row_object(dgw_fields_types.IDX_VAL_RAW) = e.Val_Var_VarGain
-                Case ClsHwCom.en_CfgVarType.ECfgVarCfgVarVarGainN
+                Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAINN
                     Row_object(dgw_fields_types.IDX_VAL_RAW) = e.Val_Var_VarGainN
-                Case ClsHwCom.en_CfgVarType.ECfgVarScale
+                Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SCALE
                     Row_object(dgw_fields_types.IDX_VAL_RAW) = e.Val_Var_Scal
-                Case ClsHwCom.en_CfgVarType.ECfgVarVarPid_001
+                Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_PID_001
                     ' VarType = Type External
                 Case Else
                     Row_object(dgw_fields_types.IDX_VAL_RAW) = e.Val
@@ -207,33 +207,33 @@ Public Class CrlParam
 
                 ' Types not listed here return Nothing, the same as an unknown name.
                 Select Case param.VarType
-                    Case ClsHwCom.en_CfgVarType.ECfgVarNumericFloat
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_FLOAT
                         Return x.Value.Val
-                    Case ClsHwCom.en_CfgVarType.ECfgVarNumericSigned
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_INT
                         Return x.Value.Val
-                    Case ClsHwCom.en_CfgVarType.ECfgVarLinFnc
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LIN_FNCT
                         Return x.Value.Val_Var_LinFnc
-                    Case ClsHwCom.en_CfgVarType.ECfgVarLinTFnc
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LINT_FNCT
                         Return x.Value.Val_Var_LinTFnc
-                    Case ClsHwCom.en_CfgVarType.ECfgVarNumericSignedLong
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LONG
                         Return x.Value.Val
-                    Case ClsHwCom.en_CfgVarType.ECfgVarScale
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SCALE
                         Return x.Value.Val_Var_Scal
-                    Case ClsHwCom.en_CfgVarType.ECfgVarSelUint8
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SEL_UCHAR
                         Return x.Value.Val
-                    Case ClsHwCom.en_CfgVarType.ECfgVarString
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_STRING
                         Return x.Value.Val_Var_String
-                    Case ClsHwCom.en_CfgVarType.ECfgVarBOOLEAN
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_UCHAR
                         Return x.Value.Val
-                    Case ClsHwCom.en_CfgVarType.ECfgVarNumericUnsigned
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_UINT
                         Return x.Value.Val
-                    Case ClsHwCom.en_CfgVarType.ECfgVarNumericUnsignedLong
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_ULONG
                         Return x.Value.Val
-                    Case ClsHwCom.en_CfgVarType.ECfgVarVarGain
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAIN
                         Return x.Value.Val_Var_VarGain
-                    Case ClsHwCom.en_CfgVarType.ECfgVarCfgVarVarGainN
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAINN
                         Return x.Value.Val_Var_VarGainN
-                    Case ClsHwCom.en_CfgVarType.ECfgVarVarPid_001
+                    Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_PID_001
                         Return x.Value.Val_Var_LinFnc
 
 
@@ -272,33 +272,33 @@ Public Class CrlParam
                     ' CLng rounds to the nearest whole number, with halves going to even: 2.5
                     ' stores 2 and 3.5 stores 4. A value CLng cannot convert throws.
                     Select Case param.VarType
-                        Case ClsHwCom.en_CfgVarType.ECfgVarNumericFloat
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_FLOAT
                             _ParRowList(ParSearched.Value.Idx).Val = CLng(val)
-                        Case ClsHwCom.en_CfgVarType.ECfgVarNumericSigned
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_INT
                             _ParRowList(ParSearched.Value.Idx).Val = CLng(val)
-                        Case ClsHwCom.en_CfgVarType.ECfgVarLinFnc
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LIN_FNCT
                             _ParRowList(ParSearched.Value.Idx).Val_Var_LinFnc = val
-                        Case ClsHwCom.en_CfgVarType.ECfgVarLinTFnc
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LINT_FNCT
                             _ParRowList(ParSearched.Value.Idx).Val_Var_LinTFnc = val
-                        Case ClsHwCom.en_CfgVarType.ECfgVarNumericSignedLong
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LONG
                             _ParRowList(ParSearched.Value.Idx).Val = CLng(val)
-                        Case ClsHwCom.en_CfgVarType.ECfgVarScale
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SCALE
                             _ParRowList(ParSearched.Value.Idx).Val_Var_Scal = val
-                        Case ClsHwCom.en_CfgVarType.ECfgVarSelUint8
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SEL_UCHAR
                             _ParRowList(ParSearched.Value.Idx).Val = CLng(val)
-                        Case ClsHwCom.en_CfgVarType.ECfgVarString
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_STRING
                             _ParRowList(ParSearched.Value.Idx).Val_Var_String = CStr(val)
-                        Case ClsHwCom.en_CfgVarType.ECfgVarBOOLEAN
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_UCHAR
                             _ParRowList(ParSearched.Value.Idx).Val = CLng(val)
-                        Case ClsHwCom.en_CfgVarType.ECfgVarNumericUnsigned
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_UINT
                             _ParRowList(ParSearched.Value.Idx).Val = CLng(val)
-                        Case ClsHwCom.en_CfgVarType.ECfgVarNumericUnsignedLong
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_ULONG
                             _ParRowList(ParSearched.Value.Idx).Val = CLng(val)
-                        Case ClsHwCom.en_CfgVarType.ECfgVarVarGain
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAIN
                             _ParRowList(ParSearched.Value.Idx).Val_Var_VarGain = val
-                        Case ClsHwCom.en_CfgVarType.ECfgVarCfgVarVarGainN
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAINN
                             _ParRowList(ParSearched.Value.Idx).Val_Var_VarGainN = val
-                        Case ClsHwCom.en_CfgVarType.ECfgVarVarPid_001
+                        Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_PID_001
                             _ParRowList(ParSearched.Value.Idx).Val_Var_LinFnc = val
 
                     End Select
@@ -382,31 +382,31 @@ Public Class CrlParam
 
 
         Select Case pr.VarType
-            Case ClsHwCom.en_CfgVarType.ECfgVarSelUint8
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SEL_UCHAR
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_SEL_UCHAR " & vbCrLf
                 ' The selector prints its index and the InType of its scale part.
                 GetMessagePrint = GetMessagePrint & "VALUE = " & pr.Val.ToString & cParSeparator & pr.Val_Var_Scal.InType.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarNumericSigned
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_INT
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_INT " & vbCrLf
                 GetMessagePrint = GetMessagePrint & "VALUE = " & pr.Val.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarNumericSignedLong
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LONG
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_LONG " & vbCrLf
                 GetMessagePrint = GetMessagePrint & "VALUE = " & pr.Val.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarNumericFloat
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_FLOAT
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_FLOAT " & vbCrLf
                 GetMessagePrint = GetMessagePrint & "VALUE = " & pr.Val.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarLinFnc
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LIN_FNCT
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_LIN_FNCT " & vbCrLf
                 GetMessagePrint = GetMessagePrint & "Active = " & If(pr.Val_Var_LinFnc.Active <> 0, "True", "False") & vbCrLf
                 GetMessagePrint = GetMessagePrint & "     Type = " & pr.Val_Var_LinFnc.Type.ToString & vbCrLf
                 GetMessagePrint = GetMessagePrint & "Negative coeff :  - a0 = " & pr.Val_Var_LinFnc.Ncoef.a0.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_LinFnc.Ncoef.a1.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_LinFnc.Ncoef.a2.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_LinFnc.Ncoef.a3.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_LinFnc.Ncoef.a4.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a4.Shf.ToString & vbCrLf
                 GetMessagePrint = GetMessagePrint & "Positive coeff :  - a0 = " & pr.Val_Var_LinFnc.Pcoef.a0.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_LinFnc.Pcoef.a1.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_LinFnc.Pcoef.a2.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_LinFnc.Pcoef.a3.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_LinFnc.Pcoef.a4.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a4.Shf.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarLinTFnc
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LINT_FNCT
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_LINT_FNCT " & vbCrLf
                 GetMessagePrint = GetMessagePrint & "Type = " & pr.Val_Var_LinTFnc.Type.ToString & vbCrLf
                 GetMessagePrint = GetMessagePrint & "X,Y Points P,N(" & pr.Val_Var_LinTFnc.Npts_p.ToString & cParSeparator & pr.Val_Var_LinTFnc.Npts_n.ToString & ") :" & vbCrLf
@@ -421,7 +421,7 @@ Public Class CrlParam
                     GetMessagePrint = GetMessagePrint & cParSpaceBig & " NXY(" & FormatNumber(i, "00") & " = " & pr.Val_Var_LinTFnc.xn(i).ToString & cParSeparator & pr.Val_Var_LinTFnc.yn(i).ToString & vbCrLf
                 Next
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarVarGain
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAIN
 
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_VAR_GAIN " & vbCrLf
                 GetMessagePrint = GetMessagePrint & "Gain Mode = " & pr.Val_Var_VarGain.CurvType.ToString & vbCrLf
@@ -433,7 +433,7 @@ Public Class CrlParam
                 GetMessagePrint = GetMessagePrint & "Positive coeff :  - a0 = " & pr.Val_Var_VarGain.Pcoef.a0.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_VarGain.Pcoef.a1.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_VarGain.Pcoef.a2.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_VarGain.Pcoef.a3.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_VarGain.Pcoef.a4.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a4.Shf.ToString & vbCrLf
                 GetMessagePrint = GetMessagePrint & "Error range = " & pr.Val_Var_VarGain.ERange.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarCfgVarVarGainN
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAINN
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_VAR_GAINN " & vbCrLf
 
                 GetMessagePrint = GetMessagePrint & "(Ref,Gain) Lower  = " & pr.Val_Var_VarGainN.GLowerRef.ToString & "; " & pr.Val_Var_VarGainN.GLowerGain.ToString & ", Intermedie = " & pr.Val_Var_VarGainN.GIntermRef.ToString & "; " & pr.Val_Var_VarGainN.GIntermGain.ToString & ", Upper = " & pr.Val_Var_VarGainN.GUpperRef.ToString & "; " & pr.Val_Var_VarGainN.GUpperGain.ToString & vbCrLf
@@ -445,16 +445,16 @@ Public Class CrlParam
                 GetMessagePrint = GetMessagePrint & "P coeff :  - a0 = " & pr.Val_Var_VarGainN.PSide.Scoef.a0.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_VarGainN.PSide.Scoef.a1.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_VarGainN.PSide.Scoef.a2.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_VarGainN.PSide.Scoef.a3.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_VarGainN.PSide.Scoef.a4.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a4.Shf.ToString & vbCrLf
 
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarScale
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SCALE
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_SCALE " & vbCrLf
                 GetMessagePrint = GetMessagePrint & "InType = " & pr.Val_Var_Scal.InType.ToString & vbCrLf
                 GetMessagePrint = GetMessagePrint & "Coeff = " & pr.Val_Var_Scal.coeff.ToString & vbCrLf
                 GetMessagePrint = GetMessagePrint & "Off = " & pr.Val_Var_Scal.off.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarVarPid_001
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_PID_001
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_VAR_PID_001 " & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarString
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_STRING
                 GetMessagePrint = GetMessagePrint & "Type = FRM_VAR_TP_STRING " & pr.VarType.ToString & vbCrLf
                 GetMessagePrint = GetMessagePrint & "VALUE = " & pr.Val_Var_String.ToString & vbCrLf
 
@@ -480,7 +480,7 @@ Public Class CrlParam
 
 
         Select Case pr.VarType
-            Case ClsHwCom.en_CfgVarType.ECfgVarSelUint8
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SEL_UCHAR
                 ' Format holds the option labels separated by commas, and Val picks one by
                 ' position. Example: Format "Off,On,Auto" with Val 1 prints "On". Val 3 or more
                 ' prints nothing after "Value = ".
@@ -492,23 +492,23 @@ Public Class CrlParam
                     GetMessagePrintSemplified += iFormat.GetValue(pr.Val) + vbCrLf
                 End If
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarNumericSigned
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_INT
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Value = " & pr.Val.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarNumericSignedLong
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LONG
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Value = " & pr.Val.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarNumericFloat
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_FLOAT
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Value = " & pr.Val.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarLinFnc
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LIN_FNCT
                 GetMessagePrintSemplified = GetMessagePrintSemplified & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "       Active = " & If(pr.Val_Var_LinFnc.Active <> 0, "True", "False") & cParSpaceBig
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Type = " & pr.Val_Var_LinFnc.Type.ToString & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "       Negative coeff:  a0 = " & pr.Val_Var_LinFnc.Ncoef.a0.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_LinFnc.Ncoef.a1.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_LinFnc.Ncoef.a2.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_LinFnc.Ncoef.a3.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_LinFnc.Ncoef.a4.Coef.ToString & "," & pr.Val_Var_LinFnc.Ncoef.a4.Shf.ToString & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "       Positive coeff:  a0 = " & pr.Val_Var_LinFnc.Pcoef.a0.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_LinFnc.Pcoef.a1.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_LinFnc.Pcoef.a2.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_LinFnc.Pcoef.a3.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_LinFnc.Pcoef.a4.Coef.ToString & "," & pr.Val_Var_LinFnc.Pcoef.a4.Shf.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarLinTFnc
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_LINT_FNCT
                 GetMessagePrintSemplified = GetMessagePrintSemplified & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Type = " & pr.Val_Var_LinTFnc.Type.ToString & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "X,Y Points P,N(" & pr.Val_Var_LinTFnc.Npts_p.ToString & cParSeparator & pr.Val_Var_LinTFnc.Npts_n.ToString & ") :" & vbCrLf
@@ -521,7 +521,7 @@ Public Class CrlParam
                     GetMessagePrintSemplified = GetMessagePrintSemplified & cParSpaceBig & " NXY(" & FormatNumber(i, "00") & " = " & pr.Val_Var_LinTFnc.xn(i).ToString & cParSeparator & pr.Val_Var_LinTFnc.yn(i).ToString & vbCrLf
                 Next
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarVarGain
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAIN
                 GetMessagePrintSemplified = GetMessagePrintSemplified & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "       Mode = " & pr.Val_Var_VarGain.CurvType.ToString & "     Gains: Lower Negative = " & pr.Val_Var_VarGain.GLowerNVal.ToString & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "       Upper Gain = " & pr.Val_Var_VarGain.GUpperVal.ToString & "     Lower Positive = " & pr.Val_Var_VarGain.GLowerPVal.ToString & vbCrLf
@@ -529,7 +529,7 @@ Public Class CrlParam
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "       Negative coeff:  a0 = " & pr.Val_Var_VarGain.Ncoef.a0.Coef.ToString & "," & pr.Val_Var_VarGain.Ncoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_VarGain.Ncoef.a1.Coef.ToString & "," & pr.Val_Var_VarGain.Ncoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_VarGain.Ncoef.a2.Coef.ToString & "," & pr.Val_Var_VarGain.Ncoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_VarGain.Ncoef.a3.Coef.ToString & "," & pr.Val_Var_VarGain.Ncoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_VarGain.Ncoef.a4.Coef.ToString & "," & pr.Val_Var_VarGain.Ncoef.a4.Shf.ToString & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "       Positive coeff:  a0 = " & pr.Val_Var_VarGain.Pcoef.a0.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_VarGain.Pcoef.a1.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_VarGain.Pcoef.a2.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_VarGain.Pcoef.a3.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_VarGain.Pcoef.a4.Coef.ToString & "," & pr.Val_Var_VarGain.Pcoef.a4.Shf.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarCfgVarVarGainN
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_GAINN
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Type = FRM_VAR_TP_VAR_GAINN " & vbCrLf
 
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "(Ref,Gain) Lower  = " & pr.Val_Var_VarGainN.GLowerRef.ToString & "; " & pr.Val_Var_VarGainN.GLowerGain.ToString & ", Intermedie = " & pr.Val_Var_VarGainN.GIntermRef.ToString & "; " & pr.Val_Var_VarGainN.GIntermGain.ToString & ", Upper = " & pr.Val_Var_VarGainN.GUpperRef.ToString & "; " & pr.Val_Var_VarGainN.GUpperGain.ToString & vbCrLf
@@ -540,17 +540,17 @@ Public Class CrlParam
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Midpoints P = " & pr.Val_Var_VarGainN.PSide.x(0).ToString & "; " & pr.Val_Var_VarGainN.PSide.y(0).ToString & cParSpaceBig & pr.Val_Var_VarGainN.PSide.x(1).ToString & "; " & pr.Val_Var_VarGainN.PSide.y(1).ToString & cParSpaceBig & pr.Val_Var_VarGainN.PSide.x(2).ToString & "; " & pr.Val_Var_VarGainN.PSide.y(2).ToString & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "P coeff :  - a0 = " & pr.Val_Var_VarGainN.PSide.Scoef.a0.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a0.Shf.ToString & " - a1 = " & pr.Val_Var_VarGainN.PSide.Scoef.a1.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a1.Shf.ToString & " - a2 = " & pr.Val_Var_VarGainN.PSide.Scoef.a2.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a2.Shf.ToString & " - a3 = " & pr.Val_Var_VarGainN.PSide.Scoef.a3.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a3.Shf.ToString & " - a4 = " & pr.Val_Var_VarGainN.PSide.Scoef.a4.Coef.ToString & "," & pr.Val_Var_VarGainN.PSide.Scoef.a4.Shf.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarScale
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_SCALE
                 GetMessagePrintSemplified = GetMessagePrintSemplified & vbCrLf
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "       Type = " & pr.Val_Var_Scal.InType.ToString & cParSpaceBig
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Coeff = " & pr.Val_Var_Scal.coeff.ToString & cParSpaceBig
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Off = " & pr.Val_Var_Scal.off.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarVarPid_001
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_VAR_PID_001
 
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Value = " & pr.Val.ToString & vbCrLf
 
-            Case ClsHwCom.en_CfgVarType.ECfgVarString
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_STRING
 
                 GetMessagePrintSemplified = GetMessagePrintSemplified & "Value = " & pr.Val_Var_String.ToString & vbCrLf
 

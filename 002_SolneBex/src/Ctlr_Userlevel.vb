@@ -150,7 +150,12 @@ Public Class Ctlr_Userlevel
         USER = 0
         USER_SPECIAL = 1
         USER_FIRMUPD = 2
+        TEST = 3
         PROD = 4 ' PROD Parameter einstellbar
+        MANUAL = 5
+        INTEG = 6
+        CHANGE = 7
+        ADVANCED = 8
         SERVICE = 16    ' Service Parameter einstellbar
         DEVELOPER = 32     ' Developer Parameter einstellbar
     End Enum

@@ -620,7 +620,7 @@ Public Class FrmMain
                 GroupBox_Prod_Fnt.Visible = True
                 CltTrace.Ckb_Logs.Visible = True
                 CrlMonitor.Ckb_Logs.Visible = True
-            Case Ctlr_Userlevel.enUI_Level.FACT
+            Case Ctlr_Userlevel.enUI_Level.SERVICE
                 'Code for setting Interface for FACTORY.
                 CrlParam_All.Ckb_SemplifiedView.Visible = True
                 CrlParam_All.Ckb_Developer.Visible = True

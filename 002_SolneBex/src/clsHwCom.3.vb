@@ -2,14 +2,7 @@ Partial Public Class ClsHwCom
 
 
 
-    Const ASCII_XON = 17
-    Const ASCII_XOFF = 19
 
-    ''' <summary>
-    ''' Size of the receive buffer in Cmd_ReqMon, large enough for a reply with many monitored
-    ''' entries.
-    ''' </summary>
-    Const MSG_PASS_RANGE = 256
 
 
     Public Sub Cmd_UpdateParAll()

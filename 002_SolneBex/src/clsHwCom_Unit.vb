@@ -13,11 +13,11 @@
         ' identity conversion.
         Dim mUnitsSupported As Boolean = False
         Select Case CfgVarType
-            Case ClsHwCom.en_CfgVarType.BIT, ClsHwCom.en_CfgVarType.SBYTE, ClsHwCom.en_CfgVarType.SWORD
+            Case ClsHwCom.en_CfgVarType.BIT, ClsHwCom.en_CfgVarType.SBYTE, ClsHwCom.en_CfgVarType.FRM_VAR_TP_INT
                 mUnitsSupported = False
-            Case ClsHwCom.en_CfgVarType.UBYTE, ClsHwCom.en_CfgVarType.UWORD, ClsHwCom.en_CfgVarType.ULONG, ClsHwCom.en_CfgVarType.SLONG
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_UCHAR, ClsHwCom.en_CfgVarType.FRM_VAR_TP_UINT, ClsHwCom.en_CfgVarType.FRM_VAR_TP_ULONG, ClsHwCom.en_CfgVarType.FRM_VAR_TP_LONG
                 mUnitsSupported = False
-            Case ClsHwCom.en_CfgVarType.FLOAT
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_FLOAT
                 mUnitsSupported = True
             Case ClsHwCom.en_CfgVarType.UWORD_UNIT
                 mUnitsSupported = True
@@ -25,7 +25,7 @@
                 mUnitsSupported = True
             Case ClsHwCom.en_CfgVarType.UBYTE_UNIT, ClsHwCom.en_CfgVarType.SBYTE_UNIT, ClsHwCom.en_CfgVarType.ULONG_UNIT
                 mUnitsSupported = True
-            Case ClsHwCom.en_CfgVarType.TEXT
+            Case ClsHwCom.en_CfgVarType.FRM_VAR_TP_STRING
                 mUnitsSupported = False
         End Select
         _Dec = dec

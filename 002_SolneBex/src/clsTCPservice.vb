@@ -1340,7 +1340,7 @@ Public Class clsTCPservice
                             Select Case args.Res
                                 Case SendEventArgsClsSrv.enResult.OK
                                     Rep = "OK; PARAM_LOAD : " + c(0) + " From " + c(1)
-                                Case SendEventArgsClsSrv.enResult.ND
+                                Case SendEventArgsClsSrv.enResult.FILENOTCOMPATIBLE
                                     Rep = "NO; PARAM_LOAD : " + c(0) + " From " + c(1) + " Not Compatible"
                                 Case Else
                                     Rep = "NO; PARAM_LOAD : " + c(0) + " From " + c(1) + " Not Found"

@@ -59,6 +59,13 @@ Namespace My.Resources
             End Get
         End Property
         
+        Public ReadOnly Property [Pict_Dratemex]() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Pict_Dratemex", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+        
         Public ReadOnly Property [Continental]() As System.Drawing.Icon
             Get
                 Dim obj As Object = ResourceManager.GetObject("Continental", resourceCulture)

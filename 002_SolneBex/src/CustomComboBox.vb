@@ -1,0 +1,6 @@
+''' <summary>
+''' CrlMonitorElm's monitor picker: a ComboBox.
+''' </summary>
+Public Class CustomComboBox
+    Inherits ComboBox
+End Class
