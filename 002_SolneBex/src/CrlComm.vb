@@ -36,7 +36,7 @@ Public Class CrlComm
 
         Dim ConnectionFound As Boolean
 
-        Dim ports As String() = SerialPort.GetPortNames
+        Dim ports As String() = SerialPort.GetPortNames.Concat(IO.Directory.GetFileSystemEntries(".", "COM*").Select(AddressOf IO.Path.GetFileName)).ToArray
 
         Dim searcher As New ManagementObjectSearcher("Select * from Win32_PnPEntity")
         Dim collection As ManagementObjectCollection = searcher.Get
@@ -338,7 +338,7 @@ Public Class CrlComm
 
     Private Sub cboCOM_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCOM.DropDown
 
-        Dim ports As String() = SerialPort.GetPortNames
+        Dim ports As String() = SerialPort.GetPortNames.Concat(IO.Directory.GetFileSystemEntries(".", "COM*").Select(AddressOf IO.Path.GetFileName)).ToArray
 
         Dim searcher As New ManagementObjectSearcher("Select * from Win32_PnPEntity")
         Dim collection As ManagementObjectCollection = searcher.Get
