@@ -1,0 +1,65 @@
+Imports System.IO
+Imports System.Threading
+Imports SolneBex
+
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs SolneBex's main window as the program does: the default instance My.Forms.FrmMain,
+''' created, loaded and pumped on one UI thread, in a working folder with a "data" folder beside
+''' it. Tests reach the window's controls on that thread through Ui.
+''' </summary>
+Public Module Gui
+    Private _Main As FrmMain
+    Private ReadOnly StartLock As New Object
+    Public ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "solnebex-tests-" & Process.GetCurrentProcess().Id, "run")
+
+    Public ReadOnly Property Main As FrmMain
+        Get
+            SyncLock StartLock
+                If _Main Is Nothing Then Start()
+                Return _Main
+            End SyncLock
+        End Get
+    End Property
+
+    Private Sub Start()
+        Directory.CreateDirectory(Path.Combine(WorkDir, "data"))
+        Directory.SetCurrentDirectory(WorkDir)
+        Dim ready As New ManualResetEventSlim
+        Dim failure As Exception = Nothing
+        Dim t As New Thread(Sub()
+                                Try
+                                    Dim f = DefaultForm(Of FrmMain)()
+                                    ' The first start writes the settings file that Load reads.
+                                    If Not File.Exists(Path.Combine("data", "App.xmt")) Then f.FileMan.StoreConfig()
+                                    f.Show()
+                                    _Main = f
+                                Catch ex As Exception
+                                    failure = ex
+                                End Try
+                                ready.Set()
+                                If failure Is Nothing Then Application.Run()
+                            End Sub)
+        t.IsBackground = True
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        ready.Wait()
+        If failure IsNot Nothing Then Throw New InvalidOperationException("FrmMain did not start: " & failure.ToString, failure)
+    End Sub
+
+    ''' <summary>The program's default instance of a form (My.Forms.X) on the calling thread.</summary>
+    Public Function DefaultForm(Of T As Form)() As T
+        Dim myProject = GetType(FrmMain).Assembly.GetType("SolneBex.My.MyProject")
+        Dim forms = myProject.GetProperty("Forms", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
+        Return DirectCast(forms.GetType().GetProperty(GetType(T).Name).GetValue(forms), T)
+    End Function
+
+    Public Sub Ui(ByVal a As Action)
+        Main.Invoke(a)
+    End Sub
+
+    Public Function Ui(Of T)(ByVal f As Func(Of T)) As T
+        Return DirectCast(Main.Invoke(f), T)
+    End Function
+End Module
