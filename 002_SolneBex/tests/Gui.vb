@@ -12,7 +12,7 @@ Imports SolneBex
 Public Module Gui
     Private _Main As FrmMain
     Private ReadOnly StartLock As New Object
-    Public ReadOnly WorkDir As String = Path.Combine(Path.GetTempPath(), "solnebex-tests-" & Process.GetCurrentProcess().Id, "run")
+    Public ReadOnly WorkDir As String = Path.Combine(If(Environment.GetEnvironmentVariable("SOLNEBEX_TEST_DIR"), Path.Combine(Path.GetTempPath(), "solnebex-tests-" & Process.GetCurrentProcess().Id)), "run")
 
     Public ReadOnly Property Main As FrmMain
         Get
@@ -53,6 +53,10 @@ Public Module Gui
         Dim myProject = GetType(FrmMain).Assembly.GetType("SolneBex.My.MyProject")
         Dim forms = myProject.GetProperty("Forms", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
         Return DirectCast(forms.GetType().GetProperty(GetType(T).Name).GetValue(forms), T)
+    End Function
+
+    Public Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
     End Function
 
     Public Sub Ui(ByVal a As Action)

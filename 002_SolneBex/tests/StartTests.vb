@@ -8,10 +8,6 @@ Public Class StartTests
         Ui(Sub() Main.Ctlr_Userlevel_Main.setlevel(level))
     End Sub
 
-    Private Shared Function Descendants(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
-    End Function
-
     <Fact>
     Public Sub MainWindowOpensWithItsParts()
         Ui(Sub()
