@@ -183,7 +183,7 @@ Public Class CtrlParam_TpLinFnct
     Private Sub CtrlParam_TpLinFnct_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         FrmMain.CrlMonitor.RemoveControl(CrlMonitorElm_X)
         FrmMain.CrlMonitor.RemoveControl(CrlMonitorElm_Y)
-        Me.Dispose()
+        If Not IsDisposed Then Me.Dispose()
     End Sub
     '/*****************************************************************************/
     ' Questa funzione è chiamata quando il controllo viene caricato

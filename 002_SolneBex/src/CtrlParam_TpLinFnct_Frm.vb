@@ -7,7 +7,7 @@ Public Class CtrlParam_TpLinFnct_Frm
     Private _Width As Integer
     Private _Top As Integer
     Private _Left As Integer
-    Private _Ct As Object
+    Private _Ct As CtrlParam_TpLinFnct
     Private _CtP As CtrlParam_TpLinFnct
     Private _CtT As CtrlParam_TpLinTFnct
 

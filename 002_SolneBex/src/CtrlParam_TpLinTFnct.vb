@@ -155,7 +155,7 @@ Public Class CtrlParam_TpLinTFnct
     Private Sub CtrlParam_TpLinTFnct_Disposed(sender As Object, e As EventArgs) Handles MyClass.Disposed
         FrmMain.CrlMonitor.RemoveControl(CrlMonitorElm_X)
         FrmMain.CrlMonitor.RemoveControl(CrlMonitorElm_Y)
-        Dispose()
+        If Not IsDisposed Then Dispose()
     End Sub
     ''' <summary>
     ''' Axes extend 20% past full scale: Truncate(100 * 1.2) = 120.

@@ -59,6 +59,33 @@ Public Module Gui
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
     End Function
 
+    ''' <summary>A key pressed in the control (its KeyDown handlers run).</summary>
+    Public Sub Press(ByVal c As Control, ByVal key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New KeyEventArgs(key)})
+    End Sub
+
+    ''' <summary>
+    ''' Runs a modal dialog's opener on the UI thread; once a form of type T is open, inspect is
+    ''' handed it and the form is closed, so the opener returns.
+    ''' </summary>
+    Public Function WithDialog(Of T As Form, R)(ByVal opener As Action, ByVal inspect As Func(Of T, R)) As R
+        Dim result As R
+        Ui(Sub()
+               Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
+               AddHandler tm.Tick, Sub()
+                                       Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                       If f Is Nothing OrElse Not f.Visible Then Exit Sub
+                                       tm.Stop()
+                                       result = inspect(f)
+                                       f.Close()
+                                   End Sub
+               tm.Start()
+               opener()
+               tm.Dispose()
+           End Sub)
+        Return result
+    End Function
+
     Public Sub Ui(ByVal a As Action)
         Main.Invoke(a)
     End Sub

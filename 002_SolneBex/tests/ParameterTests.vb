@@ -1,0 +1,179 @@
+Imports System.IO
+Imports System.Threading
+Imports Xunit
+Imports SolneBex
+
+' Parameter jobs of FrmMain and CrlParam against the board stand-in.
+Public Class ParameterTests
+    Public Sub New()
+        BoardStandIn.Start()
+        Ui(Sub()
+               Main.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.DEVELOPER)
+               Main.CrlComm.Cbk_Demo.Checked = False
+               If Main.CrlComm.Button_UnConnect.Visible Then Main.CrlComm.Button_UnConnect.PerformClick()
+               Main.CrlComm.SerialPort1.Close()
+           End Sub)
+        SerialLinkTests.Connect(completeSequence:=True)
+        Ui(Sub()
+               Dim p = Main.CrlParam_All
+               p.Ckb_Developer.Checked = True
+               p.Ckb_Conf.Checked = True
+               p.Ckb_Calib.Checked = True
+               p.Ckb_AutoUpdate.Checked = False
+               Main.Btn_Cmd_LdParm.PerformClick()
+           End Sub)
+    End Sub
+
+    Private Shared Function RowOf(ByVal name As String) As DataGridViewRow
+        Return Main.CrlParam_All.DGW_Param.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(CInt(CrlParam.dgw_fields_types.IDX_NAME)).Value) = name)
+    End Function
+
+    ''' <summary>Selects the parameter's row as a click on it does, and returns its editor.</summary>
+    Public Shared Function Edit(ByVal name As String) As Control
+        Return Ui(Function()
+                      Main.CrlParam_All.DGW_Param.CurrentCell = RowOf(name).Cells(CInt(CrlParam.dgw_fields_types.IDX_NAME))
+                      Return Main.CrlParam_All.Ctrl_TP
+                  End Function)
+    End Function
+
+    Private Shared Function Cell(ByVal name As String, ByVal field As CrlParam.dgw_fields_types) As String
+        Return Ui(Function() CStr(RowOf(name).Cells(CInt(field)).Value?.ToString))
+    End Function
+
+    Private Shared Sub Reload()
+        Ui(Sub() Main.Btn_Cmd_LdParm.PerformClick())
+    End Sub
+
+    Private Shared Function Sent() As Integer
+        Return BoardStandIn.Log.Split(ControlChars.Lf).Count(Function(l) l.Contains("RX SetPar"))
+    End Function
+
+    <Fact>
+    Public Sub LoadShowsEachRowsFields()
+        Assert.Equal("P021", Cell("Gain", CrlParam.dgw_fields_types.IDX_ID_STR))
+        Assert.Equal("300", Cell("Gain", CrlParam.dgw_fields_types.IDX_VAL_RAW))
+        Assert.Equal(FormatNumber(30, 1), Cell("Gain", CrlParam.dgw_fields_types.IDX_VAL_CONV))
+        Assert.Equal("1000", Cell("Gain", CrlParam.dgw_fields_types.IDX_MAX))
+        Assert.Equal("1", Cell("Gain", CrlParam.dgw_fields_types.IDX_DEC))
+        Assert.Equal("Loop gain", Cell("Gain", CrlParam.dgw_fields_types.IDX_DESC))
+        Assert.Equal("mA", Cell("Current_Max", CrlParam.dgw_fields_types.IDX_VAL_UNIT))
+        Assert.Equal("EXT", Ui(Function() RowOf("Enable").Cells(CInt(CrlParam.dgw_fields_types.IDX_FORM)).Value.ToString.Split(","c)(1)))
+        Assert.Equal("C000", Cell("R1_VOff", CrlParam.dgw_fields_types.IDX_ID_STR))
+    End Sub
+
+    <Fact>
+    Public Sub SelectingARowOpensTheEditorOfItsType()
+        Dim editors = {("Dither_Freq", GetType(CtrlParam_TpNum)), ("Enable", GetType(CtrlParam_TpSelect)), ("Ramp_Up", GetType(CtrlParam_TpNum)),
+                       ("Gain", GetType(CtrlParam_TpNum)), ("Current_Max", GetType(CtrlParam_TpNum)), ("R1_Scale", GetType(CtrlParam_TpScale)),
+                       ("LinFnc_A", GetType(CtrlParam_TpLinFnct)), ("Gain_Var", GetType(CtrlParam_TpVarGain)), ("PID_Pos", GetType(CtrlParam_TpNum)),
+                       ("Valve_S/N", GetType(CtrlParam_TpString)), ("Flow_Curve", GetType(CtrlParam_TpLinTFnct)), ("Gain_VarN", GetType(CtrlParam_TpVarGainN))}
+        For Each ed In editors
+            Assert.IsType(ed.Item2, Edit(ed.Item1))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EditedValuesReachTheBoardInPlainStructAndStringForm()
+        Dim num = DirectCast(Edit("Gain"), CtrlParam_TpNum)
+        Ui(Sub()
+               num.Txt_Value.Text = (35.5).ToString()
+               Press(num.Txt_Value, Keys.Enter)
+           End Sub)
+        Dim sel = DirectCast(Edit("Enable"), CtrlParam_TpSelect)
+        Ui(Sub() sel.CbxSel.SelectedIndex = 1)
+        Dim sc = DirectCast(Edit("R1_Scale"), CtrlParam_TpScale)
+        Ui(Sub()
+               sc.Txt_Gain.Text = (1.234).ToString()
+               Press(sc.Txt_Gain, Keys.Enter)
+           End Sub)
+        Dim str = DirectCast(Edit("Valve_S/N"), CtrlParam_TpString)
+        Ui(Sub()
+               str.Txt_Value.Text = "VS-777"
+               Press(str.Txt_Value, Keys.Enter)
+           End Sub)
+        Reload()
+        Assert.Equal("355", Cell("Gain", CrlParam.dgw_fields_types.IDX_VAL_RAW))
+        Assert.Equal("EXT", Cell("Enable", CrlParam.dgw_fields_types.IDX_VAL_CONV))
+        Assert.Equal("1234", Ui(Function() DirectCast(RowOf("R1_Scale").Cells(CInt(CrlParam.dgw_fields_types.IDX_VAL_RAW)).Value, ClsHwCom.stc_Frm_Var_Scal).coeff.ToString))
+        Assert.Equal("VS-777", Cell("Valve_S/N", CrlParam.dgw_fields_types.IDX_VAL_RAW))
+        Assert.Contains("RX SetParStc", BoardStandIn.Log)
+    End Sub
+
+    <Fact>
+    Public Sub OutOfRangeValuesAreRefused()
+        Dim num = DirectCast(Edit("Dither_Freq"), CtrlParam_TpNum)
+        Dim before = Sent()
+        Ui(Sub()
+               num.Txt_Value.Text = "300"
+               Press(num.Txt_Value, Keys.Enter)
+           End Sub)
+        Assert.Equal(before, Sent())
+        ' A raw value typed into the grid beyond Max is put back to the stored one.
+        Ui(Sub() RowOf("Dither_Freq").Cells(CInt(CrlParam.dgw_fields_types.IDX_VAL_RAW)).Value = 999)
+        Assert.Equal("100", Cell("Dither_Freq", CrlParam.dgw_fields_types.IDX_VAL_RAW))
+        Reload()
+        Assert.Equal("100", Cell("Dither_Freq", CrlParam.dgw_fields_types.IDX_VAL_RAW))
+    End Sub
+
+    <Fact>
+    Public Sub ZoomOpensTheCurveEditorsDialogAndBringsTheEditorBack()
+        Dim editor = Edit("LinFnc_A")
+        Dim parentInDialog = WithDialog(Of CtrlParam_TpLinFnct_Frm, Boolean)(Sub() Main.CrlParam_All.Btn_Zoom.PerformClick(), Function(f) Descendants(f).Contains(editor))
+        Assert.True(parentInDialog)
+        Assert.Same(Main.CrlParam_All, Ui(Function() editor.Parent))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateAllAndDownloadAllSendEveryRow()
+        Dim rows = Ui(Function() Main.CrlParam_All.DGW_Param.Rows.Count)
+        Dim before = Sent()
+        Ui(Sub()
+               Main.Btn_Cmd_UpAllParm.PerformClick()
+               Main.Btn_Cmd_DownLoadPar.PerformClick()
+           End Sub)
+        Assert.Equal(before + rows, Sent())
+        Assert.Contains("RX UpdateParAll", BoardStandIn.Log)
+        Assert.Contains("Downloading parameters", Ui(Function() Main.CtrlStatusBar1.WaitProgressBar.DisplayText))
+    End Sub
+
+    <Fact>
+    Public Sub EEStoreAndReloadMoveTheBoardsCopies()
+        Dim setGain = Sub(v As String)
+                          Dim num = DirectCast(Edit("Gain"), CtrlParam_TpNum)
+                          Ui(Sub()
+                                 num.Txt_Value.Text = v
+                                 Press(num.Txt_Value, Keys.Enter)
+                             End Sub)
+                      End Sub
+        Ui(Sub() Main.Ckb_CmdCompleteSequence.Checked = True)
+        setGain((41.0).ToString("0.0"))
+        Ui(Sub() Main.Btn_Cmd_EEStoreFact.PerformClick())
+        setGain((42.0).ToString("0.0"))
+        Ui(Sub() Main.Btn_Cmd_EEReloadFact.PerformClick())
+        Assert.Equal("410", Cell("Gain", CrlParam.dgw_fields_types.IDX_VAL_RAW))
+        Ui(Sub() Main.Btn_Cmd_EEReloadRomCfg.PerformClick())
+        Assert.Equal("300", Cell("Gain", CrlParam.dgw_fields_types.IDX_VAL_RAW))
+        ' The calib copy holds nothing yet: the board refuses and the error text says why.
+        Ui(Sub() Main.Btn_Cmd_EEReloadCal.PerformClick())
+        Assert.Contains("address not found", Ui(Function() Main.Txt_CmdReportErr.Text))
+    End Sub
+
+    <Fact>
+    Public Sub ValveCommandsDriveTheBoard()
+        Ui(Sub()
+               Main.Button_Cmd_DrvEn.PerformClick()
+               Main.Cbx_ForceReftype.SelectedIndex = 0
+               Main.Txb_CmdForce.Text = "50"
+               Main.Txb_CmdFrzTime.Text = "-0.001"
+               Main.Button_Cmd_ForceRef.PerformClick()
+           End Sub)
+        Dim log = BoardStandIn.Log
+        Assert.Matches("driver +enabled", log)
+        Assert.Contains("Cref0 = 12000", log)
+        Ui(Sub()
+               Main.Button_Cmd_ForceNo.PerformClick()
+               Main.Button_Cmd_DrvDis.PerformClick()
+           End Sub)
+        Assert.Matches("driver +disabled", BoardStandIn.Log)
+    End Sub
+End Class
