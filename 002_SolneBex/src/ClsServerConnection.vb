@@ -38,7 +38,7 @@ Public Class ClsServerConnection
             ServerStream.Write(Stream, 0, Stream.Length)
             ServerStream.Flush()
 
-            ServerStream.Read(mybuffer, 0, ClientSocket.ReceiveBufferSize)
+            ServerStream.Read(mybuffer, 0, Math.Min(mybuffer.Length, ClientSocket.ReceiveBufferSize))
             ReceivedData = System.Text.Encoding.ASCII.GetString(mybuffer, 0, mybuffer.Length)
 
             HandleReceivedDate(ReceivedData)
@@ -54,7 +54,7 @@ Public Class ClsServerConnection
             ServerStream.Write(Stream, 0, Stream.Length)
             ServerStream.Flush()
 
-            ServerStream.Read(mybuffer, 0, ClientSocket.ReceiveBufferSize)
+            ServerStream.Read(mybuffer, 0, Math.Min(mybuffer.Length, ClientSocket.ReceiveBufferSize))
             ReceivedData = System.Text.Encoding.ASCII.GetString(mybuffer, 0, mybuffer.Length)
 
             HandleReceivedDate(ReceivedData)
@@ -94,7 +94,7 @@ Public Class ClsServerConnection
 
             Dim receiveMsg(100000) As Byte
 
-            stream.Read(receiveMsg, 0, ClientSocket.ReceiveBufferSize)
+            stream.Read(receiveMsg, 0, Math.Min(receiveMsg.Length, ClientSocket.ReceiveBufferSize))
 
             ReceivedData = System.Text.Encoding.ASCII.GetString(receiveMsg, 0, receiveMsg.Length)
             data = ReceivedData.Split(";")
@@ -125,7 +125,7 @@ Public Class ClsServerConnection
             'Receive String
             Dim receiveMsg(100000) As Byte
 
-            stream.Read(receiveMsg, 0, ClientSocket.ReceiveBufferSize)
+            stream.Read(receiveMsg, 0, Math.Min(receiveMsg.Length, ClientSocket.ReceiveBufferSize))
             ReceivedData = System.Text.Encoding.ASCII.GetString(receiveMsg, 0, receiveMsg.Length)
         Catch ex As Exception
         End Try

@@ -310,12 +310,12 @@ Public Class clsTCPservice
                     If args.cPar IsNot Nothing Then
                         Dim Mon = args.Obj
                         If IsNumeric(Mon) Then
-                            Rep = "OK; " + c(0) + " = " + Format(Mon, "") + "; " & IIf(c.Length > 1, c(1), "")
+                            Rep = "OK; " + c(0) + " = " + Format(Mon, "") + "; " & If(c.Length > 1, c(1), "")
                         Else
-                            Rep = "OK; " + c(0) + " = """ + Mon.ToString + """; " & IIf(c.Length > 1, c(1), "")
+                            Rep = "OK; " + c(0) + " = """ + Mon.ToString + """; " & If(c.Length > 1, c(1), "")
                         End If
                     Else
-                        Rep = "NO; " + c(0) + " = ????" + "; " & IIf(c.Length > 1, c(1), "")
+                        Rep = "NO; " + c(0) + " = ????" + "; " & If(c.Length > 1, c(1), "")
                     End If
 
                 Case "WRITE_PARAMETER"

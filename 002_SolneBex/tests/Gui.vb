@@ -68,12 +68,12 @@ Public Module Gui
     ''' Runs a modal dialog's opener on the UI thread; once a form of type T is open, inspect is
     ''' handed it and the form is closed, so the opener returns.
     ''' </summary>
-    Public Function WithDialog(Of T As Form, R)(ByVal opener As Action, ByVal inspect As Func(Of T, R)) As R
+    Public Function WithDialog(Of T As Form, R)(ByVal opener As Action, ByVal inspect As Func(Of T, R), Optional ByVal match As Func(Of T, Boolean) = Nothing) As R
         Dim result As R
         Ui(Sub()
                Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
                AddHandler tm.Tick, Sub()
-                                       Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                       Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (match Is Nothing OrElse match(x)))
                                        If f Is Nothing OrElse Not f.Visible Then Exit Sub
                                        tm.Stop()
                                        result = inspect(f)
@@ -85,6 +85,11 @@ Public Module Gui
            End Sub)
         Return result
     End Function
+
+    ''' <summary>Runs opener on the UI thread and closes the message box titled title it shows.</summary>
+    Public Sub AnswerMessage(ByVal title As String, ByVal opener As Action)
+        WithDialog(Of Form, Boolean)(opener, Function(f) True, Function(f) f.Text = title)
+    End Sub
 
     Public Sub Ui(ByVal a As Action)
         Main.Invoke(a)

@@ -105,6 +105,9 @@ Public Class MonitorTests
     <Fact>
     Public Sub DiagnosticBarShowsTheBoardsFlagWords()
         Ui(Sub()
+               ' No outputs forced: DigitOut shows the board's own outputs.
+               Main.Cbx_ForceReftype.SelectedIndex = 2
+               Main.Button_Cmd_ForceNo.PerformClick()
                Main.CrlMonitor.Ckb_Cyclic.Checked = True
                Main.Button_Cmd_DrvEn.PerformClick()
            End Sub)

@@ -60,7 +60,7 @@ Namespace My
 
             If allProcesses.Length = 1 And Run_mode = En_AppRunMode.USE_REMOTE Then
 
-                System.Diagnostics.Process.Start(System.Diagnostics.Process.GetCurrentProcess().MainModule.FileName, "REMOTE_USED A55A49" & s_cmdarg_param)
+                System.Diagnostics.Process.Start(System.Windows.Forms.Application.ExecutablePath, "REMOTE_USED A55A49" & s_cmdarg_param)
 
                 Try
                     AppActivate(allProcesses(0).Id)
