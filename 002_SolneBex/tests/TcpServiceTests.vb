@@ -139,4 +139,20 @@ Public Class TcpServiceTests
             master.Kill()
         End Using
     End Sub
+    <Fact>
+    Public Sub ExternalMonitorReadsTheServicesMonitor()
+        ' The master's curve editor reads the remote copy's monitor through ClsServerConnection.
+        Send("CMD : Reference.Cmd0 = -25; -1")
+        Dim el = Ui(Function()
+                        Dim m As New CrlMonitorElm
+                        Main.CrlMonitor.AddControl(m)
+                        m.SelMonitor("CRef0Mean")
+                        Return m
+                    End Function)
+        Dim remote As New ClsServerConnection
+        Assert.StartsWith("OK; VALVE_CONNECT;", remote.connect())
+        Assert.Equal(-6000.0!, remote.Direct_RD_monitor(el))
+        Ui(Sub() Main.CrlMonitor.RemoveControl(el))
+        Send("CMD : Reference.Cmd0 = 0; 0")
+    End Sub
 End Class
