@@ -60,7 +60,7 @@ Public Class FrmBootUpdate
         End If
         ofd_load.FileName = FrmMain.FileMan.LocalStoreApp.LastFullHexName
         ofd_load.Multiselect = False
-        ofd_load.Filter = "File OBE FW Dratemex (*.Hex)|*.Hex"
+        ofd_load.Filter = "File OBE FW Dratemex (*.Hex)|*.Hex;*.hex"
         If ofd_load.ShowDialog() = Windows.Forms.DialogResult.OK Then
             FrmMain.FileMan.LocalStoreApp.LastFullHexName = ofd_load.FileName
             Tbx_HexFile.Text = FrmMain.FileMan.LocalStoreApp.LastFullHexName

@@ -153,9 +153,13 @@ Public Class ParameterTests
         Assert.Equal("410", Cell("Gain", CrlParam.dgw_fields_types.IDX_VAL_RAW))
         Ui(Sub() Main.Btn_Cmd_EEReloadRomCfg.PerformClick())
         Assert.Equal("300", Cell("Gain", CrlParam.dgw_fields_types.IDX_VAL_RAW))
-        ' The calib copy holds nothing yet: the board refuses and the error text says why.
-        Ui(Sub() Main.Btn_Cmd_EEReloadCal.PerformClick())
-        Assert.Contains("address not found", Ui(Function() Main.Txt_CmdReportErr.Text))
+        ' A store the board refuses (the driver is enabled) shows its error text.
+        Ui(Sub()
+               Main.Button_Cmd_DrvEn.PerformClick()
+               Main.Btn_Cmd_EEStoreCal.PerformClick()
+               Main.Button_Cmd_DrvDis.PerformClick()
+           End Sub)
+        Assert.Contains("write error", Ui(Function() Main.Txt_CmdReportErr.Text))
     End Sub
 
     <Fact>

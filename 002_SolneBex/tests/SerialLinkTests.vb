@@ -101,8 +101,13 @@ Public Class SerialLinkTests
     <Fact>
     Public Sub NackOfTheBoardReachesTheErrorText()
         Connect()
-        Ui(Sub() Main.CrlComm.vCom.Cmd_EELoadBase(ClsHwCom.en_ReLoad.enRELOAD_FACTORY))
-        Assert.Contains("address not found", Ui(Function() Main.Txt_CmdReportErr.Text))
+        ' The board refuses an EE write while the driver is enabled.
+        Ui(Sub()
+               Main.CrlComm.vCom.Cmd_DrvEnable(True)
+               Main.CrlComm.vCom.Cmd_EEStore(ClsHwCom.en_Store.enSTORE_USER)
+               Main.CrlComm.vCom.Cmd_DrvEnable(False)
+           End Sub)
+        Assert.Contains("write error", Ui(Function() Main.Txt_CmdReportErr.Text))
         Assert.Contains("NACK", BoardStandIn.Log)
     End Sub
 End Class

@@ -213,6 +213,7 @@ Module BoardMain
             Case &H2002 : GetTrace(f(6), f(7) Or (CInt(f(8)) << 8))
             Case &H400, &H404, &H408
                 Dim c = CopyName(typ)
+                If DrvOn Then Nack(8, "ERR__NO_PAGE_WRITE_ERR: no EE write while the driver is enabled") : Return
                 Copies(c) = Snapshot(c.Split(" "c)(0)) : SaveState()
                 Reply(typ + 1, {}, "EEStoreAck", "working " & c)
             Case &H402, &H406, &H40A, &H40C, &H40E
