@@ -55,7 +55,7 @@ Public Class FirmwareTests
     End Sub
 
     ''' <summary>An Intel hex record (addresses are bytes: twice the device's word address).</summary>
-    Private Shared Function Rec(ByVal addr As Integer, ByVal type As Integer, ByVal ParamArray data As Byte()) As String
+    Friend Shared Function Rec(ByVal addr As Integer, ByVal type As Integer, ByVal ParamArray data As Byte()) As String
         Dim b = New Byte() {CByte(data.Length), CByte(addr >> 8), CByte(addr And &HFF), CByte(type)}.Concat(data).ToArray()
         Return ":" & BitConverter.ToString(b).Replace("-", "") & CByte((256 - b.Sum(Function(x) CInt(x)) Mod 256) And &HFF).ToString("X2")
     End Function

@@ -155,4 +155,21 @@ Public Class TcpServiceTests
         Ui(Sub() Main.CrlMonitor.RemoveControl(el))
         Send("CMD : Reference.Cmd0 = 0; 0")
     End Sub
+    <Fact>
+    Public Sub ProgramUpdateDownloadsTheFileThroughTheBootloaderAndReconnects()
+        ' Monitor polling stays off while the bootloader runs.
+        Ui(Sub()
+               Main.CrlMonitor.Ckb_Cyclic.Checked = False
+               Main.CrlMonitor.Tmr_Monitor.Stop()
+               Main.CltTrace.Tmr_Monitor.Stop()
+           End Sub)
+        Dim hex = Path.Combine(WorkDir, "remote.hex")
+        IO.File.WriteAllLines(hex, {FirmwareTests.Rec(&H2000, 0, &H21, &H43, &H65, 0), FirmwareTests.Rec(0, 1)})
+        Dim mark = BoardStandIn.Log.Length
+        Assert.Equal("OK; PROG_UPDATE : PROGRAM From """ & hex & """", Send("PROG_UPDATE : PROGRAM = """ & hex & """"))
+        Dim log = BoardStandIn.Log.Substring(mark)
+        Assert.Contains("RX boot WRITE_PM", log)
+        Assert.InRange(log.LastIndexOf("RX QueryVers"), log.IndexOf("boot RESET"), Integer.MaxValue)
+        Assert.Equal("21-43-65", BitConverter.ToString(IO.File.ReadAllBytes(Path.Combine(WorkDir, "board-state.txt.pm")), (&H1000 \ 2) * 3, 3))
+    End Sub
 End Class
