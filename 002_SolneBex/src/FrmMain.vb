@@ -561,6 +561,8 @@ Public Class FrmMain
     Private Sub PrintParameters_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintParameters.PrintPage
         Dim PrintText As String
         Dim yPos As Single = yMargin
+        ' Mono's print graphics draws in points from the page corner (PageUnit Display and OriginAtMargins have no effect).
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then e.Graphics.ScaleTransform(0.72, 0.72) : e.Graphics.TranslateTransform(e.MarginBounds.X, e.MarginBounds.Y)
 
         If PageNum = 0 Then
             PrintText = Me.Text.Split(":")(1) & vbNewLine
@@ -763,11 +765,22 @@ Public Class FrmMain
     End Sub
 
     Private Sub Btn_SeletFileProdLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_SeletFileProdLoad.Click
-
+        OpenFileDialog1.Filter = "File SOLVETRO Parameters(*.amt)|*.amt"
+        If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            TextBox1.Text = OpenFileDialog1.FileName
+        End If
     End Sub
 
     Private Sub Btn_Cmd_ProdLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Cmd_ProdLoad.Click
-
+        If FileMan.LoadByFileName(TextBox1.Text, parAR, Me.CrlComm.Cbk_Demo.Checked, 0) = ClsFileMng.eFileResult.OK Then
+            CrlParam_All.ListClear()
+            CrlParam_All.ListAddPar(parAR)
+            Btn_Cmd_DownLoadPar_Click(sender, e)
+            Me.CrlComm.vCom.Cmd_EEStore(ClsHwCom.en_Store.enSTORE_USER)
+            Me.CrlComm.vCom.Cmd_EEStore(ClsHwCom.en_Store.enSTORE_FACTORY)
+            Me.CrlComm.vCom.Cmd_EEStore(ClsHwCom.en_Store.enSTORE_CALIB)
+            MsgBox("Finish")
+        End If
     End Sub
 
     Private Sub SaveCfgToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveCfgToolStripButton.Click

@@ -315,9 +315,9 @@ Public Class ClsFileMng
                             End Select
                             Select Case FrmLoadParmMode.Cbx_LoadTypeSet.SelectedIndex
                                 Case 0
-                                    loadedTabId = en_CfgTabID.FRM_TAB_TP_CALIB
-                                Case 1
                                     loadedTabId = en_CfgTabID.FRM_TAB_TP_CFG
+                                Case 1
+                                    loadedTabId = en_CfgTabID.FRM_TAB_TP_CALIB
                                 Case 2
                                     loadedTabId = en_CfgTabID.FRM_TAB_TP_ALL
                             End Select
