@@ -128,7 +128,7 @@ Public Class FileTests
     End Function
 
     ''' <summary>The text of a PDF printed since the tests began that holds text.</summary>
-    Private Shared Function Pdf(ByVal text As String) As String
+    Friend Shared Function Pdf(ByVal text As String) As String
         Dim dir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim sw = Stopwatch.StartNew()
         Do While sw.ElapsedMilliseconds < 60000

@@ -172,4 +172,11 @@ Public Class TcpServiceTests
         Assert.InRange(log.LastIndexOf("RX QueryVers"), log.IndexOf("boot RESET"), Integer.MaxValue)
         Assert.Equal("21-43-65", BitConverter.ToString(IO.File.ReadAllBytes(Path.Combine(WorkDir, "board-state.txt.pm")), (&H1000 \ 2) * 3, 3))
     End Sub
+    <Fact>
+    Public Sub ParameterPrintGoesToThePrinter()
+        Dim stamp = "TCP-" & Now.Ticks Mod 1000000
+        Assert.StartsWith("OK;", Send("WRITE_PARAMETER : Valve_S/N = " & stamp))
+        Assert.StartsWith("OK; PARAM_PRINT", Send("PARAM_PRINT : ALL = ""remote.pdf"""))
+        Assert.Contains("Valve_S/N", FileTests.Pdf(stamp))
+    End Sub
 End Class
