@@ -13,13 +13,7 @@ Public Class FileTests
     Private Shared ReadOnly Accept As Action(Of Form) = Sub(f) f.AcceptButton.PerformClick()
 
     Public Sub New()
-        BoardStandIn.Start()
-        Ui(Sub()
-               Main.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.DEVELOPER)
-               Main.CrlComm.Cbk_Demo.Checked = False
-               If Main.CrlComm.Button_UnConnect.Visible Then Main.CrlComm.Button_UnConnect.PerformClick()
-               Main.CrlComm.SerialPort1.Close()
-           End Sub)
+        SerialLinkTests.Disconnected()
         SerialLinkTests.Connect(completeSequence:=True)
         Ui(Sub()
                Main.CrlParam_All.Ckb_Developer.Checked = True

@@ -9,16 +9,11 @@ Imports Row = SolneBex.clsHwCom_Mem_cMemRow
 ' row rules the update rests on. The stand-in reports a PIC33EP512MC506: 1024-instruction rows.
 Public Class FirmwareTests
     Public Sub New()
-        BoardStandIn.Start()
+        SerialLinkTests.Disconnected()
         Ui(Sub()
-               Main.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.DEVELOPER)
-               Main.CrlComm.Cbk_Demo.Checked = False
-               Main.CrlComm.Chk_Autoconnect.Checked = False
                ' Cyclic monitor or trace requests (left on by other jobs) would reach the bootloader too.
                Main.CrlMonitor.Tmr_Monitor.Stop()
                Main.CltTrace.Tmr_Monitor.Stop()
-               If Main.CrlComm.Button_UnConnect.Visible Then Main.CrlComm.Button_UnConnect.PerformClick()
-               Main.CrlComm.SerialPort1.Close()
            End Sub)
         SerialLinkTests.Connect()
     End Sub

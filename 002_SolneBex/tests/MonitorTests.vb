@@ -6,13 +6,7 @@ Imports SolneBex
 ' Monitor, diagnostic bar, trace graph and a curve editor's automatic read against the board.
 Public Class MonitorTests
     Public Sub New()
-        BoardStandIn.Start()
-        Ui(Sub()
-               Main.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.DEVELOPER)
-               Main.CrlComm.Cbk_Demo.Checked = False
-               If Main.CrlComm.Button_UnConnect.Visible Then Main.CrlComm.Button_UnConnect.PerformClick()
-               Main.CrlComm.SerialPort1.Close()
-           End Sub)
+        SerialLinkTests.Disconnected()
         SerialLinkTests.Connect(completeSequence:=True)
     End Sub
 

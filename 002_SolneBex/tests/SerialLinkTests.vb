@@ -7,6 +7,11 @@ Imports SolneBex
 ' CrlComm and ClsHwCom on the real serial path.
 Public Class SerialLinkTests
     Public Sub New()
+        SerialLinkTests.Disconnected()
+    End Sub
+
+    ''' <summary>Starts the board stand-in and leaves SolneBex disconnected, at developer level.</summary>
+    Public Shared Sub Disconnected()
         BoardStandIn.Start()
         Ui(Sub()
                Main.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.DEVELOPER)

@@ -14,13 +14,7 @@ Public Class TcpServiceTests
     Private ReadOnly Client As New TcpClient
 
     Public Sub New()
-        BoardStandIn.Start()
-        Ui(Sub()
-               Main.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.DEVELOPER)
-               Main.CrlComm.Cbk_Demo.Checked = False
-               If Main.CrlComm.Button_UnConnect.Visible Then Main.CrlComm.Button_UnConnect.PerformClick()
-               Main.CrlComm.SerialPort1.Close()
-           End Sub)
+        SerialLinkTests.Disconnected()
         SerialLinkTests.Connect(completeSequence:=True)
         ' "Save SOLVETRO setting": the parameter and monitor lists the service loads at its first client.
         AnswerMessage("SOLVETRO Config Store", Sub() Main.SaveCfgToolStripButton.PerformClick())
