@@ -37,37 +37,6 @@ Public Class FileTests
         Return Path.Combine(WorkDir, "files", name)
     End Function
 
-    ''' <summary>
-    ''' Runs opener on the UI thread; each modal dialog it opens is handed in turn to the next
-    ''' answer, which closes it (one past the answers is closed as it is). Gives their titles.
-    ''' </summary>
-    Private Shared Function Answer(ByVal opener As Action, ByVal ParamArray answers As Action(Of Form)()) As List(Of String)
-        Dim seen As New List(Of Form)
-        Ui(Sub()
-               Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
-               AddHandler tm.Tick, Sub()
-                                       Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso Not seen.Contains(x))
-                                       If f Is Nothing Then Exit Sub
-                                       seen.Add(f)
-                                       If seen.Count <= answers.Length Then answers(seen.Count - 1)(f) Else f.Close()
-                                   End Sub
-               tm.Start()
-               Try
-                   opener()
-               Finally
-                   tm.Dispose()
-               End Try
-           End Sub)
-        Return seen.Select(Function(f) f.Text).ToList()
-    End Function
-
-    Private Shared Function FileNamed(ByVal file As String) As Action(Of Form)
-        Return Sub(f)
-                   Descendants(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                   f.AcceptButton.PerformClick()
-               End Sub
-    End Function
-
     Private Shared Function Button(ByVal text As String) As Action(Of Form)
         Return Sub(f) Descendants(f).OfType(Of Windows.Forms.Button).First(Function(b) b.Text = text).PerformClick()
     End Function
@@ -104,11 +73,7 @@ Public Class FileTests
     End Function
 
     Private Shared Sub SetSerial(ByVal sn As String)
-        Dim str = DirectCast(ParameterTests.Edit("Valve_S/N"), CtrlParam_TpString)
-        Ui(Sub()
-               str.Txt_Value.Text = sn
-               Press(str.Txt_Value, Keys.Enter)
-           End Sub)
+        Enter(DirectCast(ParameterTests.Edit("Valve_S/N"), CtrlParam_TpString).Txt_Value, sn)
     End Sub
 
     ''' <summary>A value of the board's state: a table row's or an EE copy's.</summary>

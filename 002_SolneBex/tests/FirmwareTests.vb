@@ -34,21 +34,6 @@ Public Class FirmwareTests
         Return text
     End Function
 
-    ''' <summary>"....": types the file's path into the open-file dialog and presses Open.</summary>
-    Private Shared Sub PickFile(ByVal f As FrmBootUpdate, ByVal file As String)
-        Dim tm As New Timer With {.Interval = 200}
-        AddHandler tm.Tick, Sub()
-                                Dim d = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso Not TypeOf x Is FrmBootUpdate)
-                                If d Is Nothing Then Exit Sub
-                                tm.Stop()
-                                Descendants(d).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
-                                Descendants(d).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open").PerformClick()
-                            End Sub
-        tm.Start()
-        f.Btn_SeletFile.PerformClick()
-        tm.Dispose()
-    End Sub
-
     ''' <summary>An Intel hex record (addresses are bytes: twice the device's word address).</summary>
     Friend Shared Function Rec(ByVal addr As Integer, ByVal type As Integer, ByVal ParamArray data As Byte()) As String
         Dim b = New Byte() {CByte(data.Length), CByte(addr >> 8), CByte(addr And &HFF), CByte(type)}.Concat(data).ToArray()
@@ -92,7 +77,7 @@ Public Class FirmwareTests
                      f.Cbx_PresRegister.Checked = True
                      f.Cbx_PresEEData.Checked = True
                      f.Btn_BootModeStart.PerformClick()
-                     PickFile(f, hex)
+                     Answer(Sub() f.Btn_SeletFile.PerformClick(), FileNamed(hex))
                      f.Btn_UpdateFw.PerformClick()
                  End Sub)
         Assert.Equal(hex, Ui(Function() DefaultForm(Of FrmBootUpdate)().Tbx_HexFile.Text))

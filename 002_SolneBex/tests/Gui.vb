@@ -64,16 +64,60 @@ Public Module Gui
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>Text typed into the box, then Enter.</summary>
+    Public Sub Enter(ByVal box As TextBox, ByVal text As String)
+        Ui(Sub()
+               box.Text = text
+               Press(box, Keys.Enter)
+           End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Runs opener on the UI thread; each modal dialog it opens is handed in turn to the next
+    ''' answer, which closes it (one past the answers is closed as it is). Gives their titles.
+    ''' </summary>
+    Public Function Answer(ByVal opener As Action, ByVal ParamArray answers As Action(Of Form)()) As List(Of String)
+        Dim seen As New List(Of Form)
+        Ui(Sub()
+               ' Dialogs already open (the one a test works in) are not answered.
+               seen.AddRange(Application.OpenForms.Cast(Of Form))
+               Dim before = seen.Count
+               Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
+               AddHandler tm.Tick, Sub()
+                                       Dim f = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(x) x.Modal AndAlso x.Visible AndAlso Not seen.Contains(x))
+                                       If f Is Nothing Then Exit Sub
+                                       seen.Add(f)
+                                       If seen.Count - before <= answers.Length Then answers(seen.Count - before - 1)(f) Else f.Close()
+                                   End Sub
+               tm.Start()
+               Try
+                   opener()
+               Finally
+                   tm.Dispose()
+               End Try
+               seen.RemoveRange(0, before)
+           End Sub)
+        Return seen.Select(Function(f) f.Text).ToList()
+    End Function
+
+    ''' <summary>A file dialog's answer: the path typed in, then its accept button.</summary>
+    Public Function FileNamed(ByVal file As String) As Action(Of Form)
+        Return Sub(f)
+                   Descendants(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+                   f.AcceptButton.PerformClick()
+               End Sub
+    End Function
+
     ''' <summary>
     ''' Runs a modal dialog's opener on the UI thread; once a form of type T is open, inspect is
     ''' handed it and the form is closed, so the opener returns.
     ''' </summary>
-    Public Function WithDialog(Of T As Form, R)(ByVal opener As Action, ByVal inspect As Func(Of T, R), Optional ByVal match As Func(Of T, Boolean) = Nothing) As R
+    Public Function WithDialog(Of T As Form, R)(ByVal opener As Action, ByVal inspect As Func(Of T, R)) As R
         Dim result As R
         Ui(Sub()
                Dim tm As New System.Windows.Forms.Timer With {.Interval = 200}
                AddHandler tm.Tick, Sub()
-                                       Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible AndAlso (match Is Nothing OrElse match(x)))
+                                       Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
                                        If f Is Nothing OrElse Not f.Visible Then Exit Sub
                                        tm.Stop()
                                        result = inspect(f)
@@ -85,11 +129,6 @@ Public Module Gui
            End Sub)
         Return result
     End Function
-
-    ''' <summary>Runs opener on the UI thread and closes the message box titled title it shows.</summary>
-    Public Sub AnswerMessage(ByVal title As String, ByVal opener As Action)
-        WithDialog(Of Form, Boolean)(opener, Function(f) True, Function(f) f.Text = title)
-    End Sub
 
     Public Sub Ui(ByVal a As Action)
         Main.Invoke(a)

@@ -192,7 +192,7 @@ Public Class MonitorTests
                Main.Button_Cmd_DrvDis.PerformClick()
                Main.Btn_Cmd_LdParm.PerformClick()
            End Sub)
-        Dim stored = Ui(Function() DirectCast(Main.CrlParam_All.DGW_Param.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(CInt(CrlParam.dgw_fields_types.IDX_NAME)).Value) = "LinFnc_A").Cells(CInt(CrlParam.dgw_fields_types.IDX_VAL_RAW)).Value, ClsHwCom.stc_Frm_Var_LinFnc))
+        Dim stored = Ui(Function() DirectCast(ParameterTests.RowOf("LinFnc_A").Cells(CInt(CrlParam.dgw_fields_types.IDX_VAL_RAW)).Value, ClsHwCom.stc_Frm_Var_LinFnc))
         Assert.Equal(sent.Pcoef.a1.Coef, stored.Pcoef.a1.Coef)
         Assert.Equal(sent.Ncoef.a2.Shf, stored.Ncoef.a2.Shf)
     End Sub

@@ -18,7 +18,7 @@ Public Class ParameterTests
            End Sub)
     End Sub
 
-    Private Shared Function RowOf(ByVal name As String) As DataGridViewRow
+    Friend Shared Function RowOf(ByVal name As String) As DataGridViewRow
         Return Main.CrlParam_All.DGW_Param.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(CInt(CrlParam.dgw_fields_types.IDX_NAME)).Value) = name)
     End Function
 
@@ -68,23 +68,11 @@ Public Class ParameterTests
 
     <Fact>
     Public Sub EditedValuesReachTheBoardInPlainStructAndStringForm()
-        Dim num = DirectCast(Edit("Gain"), CtrlParam_TpNum)
-        Ui(Sub()
-               num.Txt_Value.Text = (35.5).ToString()
-               Press(num.Txt_Value, Keys.Enter)
-           End Sub)
+        Enter(DirectCast(Edit("Gain"), CtrlParam_TpNum).Txt_Value, (35.5).ToString())
         Dim sel = DirectCast(Edit("Enable"), CtrlParam_TpSelect)
         Ui(Sub() sel.CbxSel.SelectedIndex = 1)
-        Dim sc = DirectCast(Edit("R1_Scale"), CtrlParam_TpScale)
-        Ui(Sub()
-               sc.Txt_Gain.Text = (1.234).ToString()
-               Press(sc.Txt_Gain, Keys.Enter)
-           End Sub)
-        Dim str = DirectCast(Edit("Valve_S/N"), CtrlParam_TpString)
-        Ui(Sub()
-               str.Txt_Value.Text = "VS-777"
-               Press(str.Txt_Value, Keys.Enter)
-           End Sub)
+        Enter(DirectCast(Edit("R1_Scale"), CtrlParam_TpScale).Txt_Gain, (1.234).ToString())
+        Enter(DirectCast(Edit("Valve_S/N"), CtrlParam_TpString).Txt_Value, "VS-777")
         Reload()
         Assert.Equal("355", Cell("Gain", CrlParam.dgw_fields_types.IDX_VAL_RAW))
         Assert.Equal("EXT", Cell("Enable", CrlParam.dgw_fields_types.IDX_VAL_CONV))
@@ -97,10 +85,7 @@ Public Class ParameterTests
     Public Sub OutOfRangeValuesAreRefused()
         Dim num = DirectCast(Edit("Dither_Freq"), CtrlParam_TpNum)
         Dim before = Sent()
-        Ui(Sub()
-               num.Txt_Value.Text = "300"
-               Press(num.Txt_Value, Keys.Enter)
-           End Sub)
+        Enter(num.Txt_Value, "300")
         Assert.Equal(before, Sent())
         ' A raw value typed into the grid beyond Max is put back to the stored one.
         Ui(Sub() RowOf("Dither_Freq").Cells(CInt(CrlParam.dgw_fields_types.IDX_VAL_RAW)).Value = 999)
@@ -132,13 +117,7 @@ Public Class ParameterTests
 
     <Fact>
     Public Sub EEStoreAndReloadMoveTheBoardsCopies()
-        Dim setGain = Sub(v As String)
-                          Dim num = DirectCast(Edit("Gain"), CtrlParam_TpNum)
-                          Ui(Sub()
-                                 num.Txt_Value.Text = v
-                                 Press(num.Txt_Value, Keys.Enter)
-                             End Sub)
-                      End Sub
+        Dim setGain = Sub(v As String) Enter(DirectCast(Edit("Gain"), CtrlParam_TpNum).Txt_Value, v)
         Ui(Sub() Main.Ckb_CmdCompleteSequence.Checked = True)
         setGain((41.0).ToString("0.0"))
         Ui(Sub() Main.Btn_Cmd_EEStoreFact.PerformClick())

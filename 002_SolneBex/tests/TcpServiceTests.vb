@@ -17,7 +17,7 @@ Public Class TcpServiceTests
         SerialLinkTests.Disconnected()
         SerialLinkTests.Connect(completeSequence:=True)
         ' "Save SOLVETRO setting": the parameter and monitor lists the service loads at its first client.
-        AnswerMessage("SOLVETRO Config Store", Sub() Main.SaveCfgToolStripButton.PerformClick())
+        Assert.Equal({"SOLVETRO Config Store"}, Answer(Sub() Main.SaveCfgToolStripButton.PerformClick()))
         Dim address = Dns.Resolve(Dns.GetHostName()).AddressList(0)
         Dim sw = Stopwatch.StartNew()
         Do
