@@ -915,7 +915,7 @@ Partial Public Class ClsHwCom
                     ReDim Preserve pa(pa.Length + 3 - 1)
 
                     pa(Np).Idx = Np
-                    pa(Np).ID = 1
+                    pa(Np).ID = Np
                     pa(Np).ID_str = "M" & pa(Np).ID.ToString
                     pa(Np).Name = (pa(Np).ID.ToString)
                     pa(Np).TabType = MsgType

@@ -567,11 +567,10 @@ Public Class CltTraceGph
     End Sub
 
     Private Sub Txb_Time_check()
-        Dim SampTime As Integer = CInt(Txb_Time.Text)
         ' Only developer level forces at least 100 ms in timer mode. Other levels pick the mode at
         ' Start.
         If FrmMain.Ctlr_Userlevel_Main.UserLevel = Ctlr_Userlevel.enUI_Level.DEVELOPER Then
-            If Txb_Time.Text = "" Or Not IsNumeric(Txb_Time.Text) Or (Not Ckb_ReadBuffered.Checked And SampTime < 100) Then
+            If Txb_Time.Text = "" OrElse Not IsNumeric(Txb_Time.Text) OrElse (Not Ckb_ReadBuffered.Checked And CInt(Txb_Time.Text) < 100) Then
                 Txb_Time.Text = CStr(100)
             End If
 

@@ -135,7 +135,10 @@ Public Class MonitorTests
         ' Timer mode: monitor samples are plotted and logged.
         Ui(Sub()
                t.Ckb_ReadBuffered.Checked = False
-               t.Txb_Time.Text = "100"
+               ' A time that is no number is set back to 100 ms on leaving the box.
+               t.Txb_Time.Text = "abc"
+               GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(t.Txb_Time, {EventArgs.Empty})
+               Assert.Equal("100", t.Txb_Time.Text)
                t.Ckb_Logs.Checked = True
                t.Btn_Start.PerformClick()
            End Sub)

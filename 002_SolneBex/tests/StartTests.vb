@@ -37,6 +37,12 @@ Public Class StartTests
             Dim items = Ui(Function() Descendants(owner).OfType(Of CrlMonitorElm)().First().Cbx_Mon.Items.Count)
             Assert.True(items > 1, owner.Name & " items: " & items)
         Next
+        ' Each offline monitor picked shows its own row's format.
+        Dim el = Ui(Function() Descendants(Main.CrlMonitor).OfType(Of CrlMonitorElm)().First())
+        For Each pick In {(1, "Volt"), (2, "A;1.0;100"), (3, "ms;2.0;0")}
+            Ui(Sub() el.Cbx_Mon.SelectedIndex = pick.Item1)
+            Assert.Equal(pick.Item2, Ui(Function() el.ToolTipMon.GetToolTip(el.Txb_Mon)))
+        Next
         Ui(Sub() Main.CrlComm.Button_UnConnect.PerformClick())
     End Sub
 
