@@ -71,7 +71,10 @@ Public Class TcpServiceTests
         Assert.Equal("OK; Input Enable = 1", Send("Read_Input : Enable"))
         Assert.Equal("OK; Output DO_1_CMD = 1", Send("Write_Output : DO_1_CMD = 1"))
         Assert.Contains("Outputs = 2 unlimited", BoardStandIn.Log)
+        Assert.Equal("OK; Output DO_1_CMD = 1", Send("READ_OUTPUT : DO_1_CMD"))
         Assert.Equal("OK; Output FaultCMD = 0", Send("READ_OUTPUT : FaultCMD"))
+        Send("Write_Output : DO_1_CMD = 0")
+        Assert.Equal("OK; Output DO_1_CMD = 0", Send("READ_OUTPUT : DO_1_CMD"))
         Assert.Equal("OK; Cmd Enable = False", Send("CMD : Enable = 0"))
         Assert.Matches("driver +disabled", BoardStandIn.Log)
     End Sub

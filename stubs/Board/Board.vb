@@ -347,7 +347,7 @@ Module BoardMain
         Select Case Tabs("MON")(id(2)).Value
             Case "errors" : Return If(c0 >= 24000, 8, 0) Or If(c0 <= -24000, 4, 0) Or If(c1 >= 24000, &H20, 0) Or If(c1 <= -24000, &H10, 0) Or If(Temp >= 800, &H800000, 0)
             Case "warning" : Return If(Temp >= 600, 1, 0)
-            Case "digout" : Return If(Forced(2), FVal(2), 1 Or If(DrvOn, &H3C00, 0))
+            Case "digout" : Return If(Forced(2), FVal(2) << 6, 1 Or If(DrvOn, &H3C00, 0)) ' forced 1/2/4/8: FaultCMD DO_1_CMD GenOutput_1/2 on &H40..&H200
             Case "digin" : Return If(DrvOn, 1, 0)
             Case "cref0" : Return c0
             Case "cref1" : Return c1
