@@ -14,6 +14,9 @@ Public Module Gui
     Private ReadOnly StartLock As New Object
     Public ReadOnly WorkDir As String = Path.Combine(If(Environment.GetEnvironmentVariable("SOLNEBEX_TEST_DIR"), Path.Combine(Path.GetTempPath(), "solnebex-tests-" & Process.GetCurrentProcess().Id)), "run")
 
+    ''' <summary>The settings file that ships with SolneBex (data/App.xmt).</summary>
+    Public ReadOnly ShippedSettings As String = Path.Combine(Path.GetDirectoryName(GetType(FrmMain).Assembly.Location), "data", "App.xmt")
+
     Public ReadOnly Property Main As FrmMain
         Get
             SyncLock StartLock
@@ -25,14 +28,13 @@ Public Module Gui
 
     Private Sub Start()
         Directory.CreateDirectory(Path.Combine(WorkDir, "data"))
+        File.Copy(ShippedSettings, Path.Combine(WorkDir, "data", "App.xmt"), True)
         Directory.SetCurrentDirectory(WorkDir)
         Dim ready As New ManualResetEventSlim
         Dim failure As Exception = Nothing
         Dim t As New Thread(Sub()
                                 Try
                                     Dim f = DefaultForm(Of FrmMain)()
-                                    ' The first start writes the settings file that Load reads.
-                                    If Not File.Exists(Path.Combine("data", "App.xmt")) Then f.FileMan.StoreConfig()
                                     f.Show()
                                     _Main = f
                                 Catch ex As Exception

@@ -115,7 +115,7 @@ Public Class TcpServiceTests
     Public Sub MasterStartsTheRemoteCopyWithItsFile()
         Dim dir = Path.Combine(WorkDir, "..", "master")
         Directory.CreateDirectory(Path.Combine(dir, "data"))
-        IO.File.Copy(Path.Combine(WorkDir, "data", "App.xmt"), Path.Combine(dir, "data", "App.xmt"), True)
+        IO.File.Copy(ShippedSettings, Path.Combine(dir, "data", "App.xmt"), True)
         Dim exe = GetType(FrmMain).Assembly.Location
         Dim file = Path.Combine(dir, "start.amt")
         Dim psi As New ProcessStartInfo("mono", """" & exe & """ USE_REMOTE A55A49 """ & file & """") With {.UseShellExecute = False, .WorkingDirectory = dir}
