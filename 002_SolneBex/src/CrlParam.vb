@@ -628,7 +628,6 @@ Public Class CrlParam
                 Case enFrm_Var_type.FRM_VAR_TP_LIN_FNCT
                     Ctrl_TP = New CtrlParam_TpLinFnct()
                     DirectCast(Ctrl_TP, CtrlParam_TpLinFnct).Ppar = _ParRowList(dgr.CurrentCellAddress.Y)
-                    DirectCast(Ctrl_TP, CtrlParam_TpLinFnct).SetPreview(True)
                     AddHandler DirectCast(Ctrl_TP, CtrlParam_TpLinFnct).ValChange, AddressOf Ctrl_TPevt
                     AddHandler DirectCast(Ctrl_TP, CtrlParam_TpLinFnct).ForceRef, AddressOf Ctrl_ForceReferece
                     AddHandler DirectCast(Ctrl_TP, CtrlParam_TpLinFnct).ParamSend, AddressOf Ctrl_ParamSend
@@ -642,7 +641,6 @@ Public Class CrlParam
                     DirectCast(Ctrl_TP, CtrlParam_TpLinTFnct).Ppar = _ParRowList(dgr.CurrentCellAddress.Y)
                     DirectCast(Ctrl_TP, CtrlParam_TpLinTFnct).Prm_TpLinTFnct_MonX = Prm_TpLinTFnct_MonX
                     DirectCast(Ctrl_TP, CtrlParam_TpLinTFnct).Prm_TpLinTFnct_MonY = Prm_TpLinTFnct_MonY
-                    DirectCast(Ctrl_TP, CtrlParam_TpLinTFnct).SetPreview(True)
                     AddHandler DirectCast(Ctrl_TP, CtrlParam_TpLinTFnct).ValChange, AddressOf Ctrl_TPevt
                     AddHandler DirectCast(Ctrl_TP, CtrlParam_TpLinTFnct).ForceRef, AddressOf Ctrl_ForceReferece
                     AddHandler DirectCast(Ctrl_TP, CtrlParam_TpLinTFnct).ParamSend, AddressOf Ctrl_ParamSend
@@ -652,7 +650,6 @@ Public Class CrlParam
                 Case enFrm_Var_type.FRM_VAR_TP_VAR_GAIN
                     Ctrl_TP = New CtrlParam_TpVarGain()
                     DirectCast(Ctrl_TP, CtrlParam_TpVarGain).Ppar = _ParRowList(dgr.CurrentCellAddress.Y)
-                    DirectCast(Ctrl_TP, CtrlParam_TpVarGain).SetPreview(True)
                     AddHandler DirectCast(Ctrl_TP, CtrlParam_TpVarGain).ValChange, AddressOf Ctrl_TPevt
                     dgr.Rows(dgr.CurrentCellAddress.Y).Cells(dgw_fields_types.IDX_VAL_CONV).Value = "---"
                     Btn_Zoom.Visible = True
@@ -660,7 +657,6 @@ Public Class CrlParam
                 Case enFrm_Var_type.FRM_VAR_TP_VAR_GAINN
                     Ctrl_TP = New CtrlParam_TpVarGainN()
                     DirectCast(Ctrl_TP, CtrlParam_TpVarGainN).Ppar = _ParRowList(dgr.CurrentCellAddress.Y)
-                    DirectCast(Ctrl_TP, CtrlParam_TpVarGainN).SetPreview(True)
                     AddHandler DirectCast(Ctrl_TP, CtrlParam_TpVarGainN).ValChange, AddressOf Ctrl_TPevt
                     dgr.Rows(dgr.CurrentCellAddress.Y).Cells(dgw_fields_types.IDX_VAL_CONV).Value = "---"
                     Btn_Zoom.Visible = True
@@ -704,6 +700,10 @@ Public Class CrlParam
             Ctrl_TP.Size = s : Ctrl_TP.Anchor = (AnchorStyles.Bottom Or AnchorStyles.Left)
 
             Me.Controls.Add(Ctrl_TP)
+            ' The curve editors hide their measuring controls only once they have this size: under
+            ' Mono a hidden anchored control does not follow a resize, and would sit past the
+            ' zoom dialog's edge.
+            If TypeOf Ctrl_TP Is CtrlParam_TpLinFnct OrElse TypeOf Ctrl_TP Is CtrlParam_TpLinTFnct OrElse TypeOf Ctrl_TP Is CtrlParam_TpVarGain OrElse TypeOf Ctrl_TP Is CtrlParam_TpVarGainN Then CType(Ctrl_TP, Object).SetPreview(True)
 
             ' This fixed height of 256 replaces the height set by Load or Resize.
             DGW_Param.Height = 256
