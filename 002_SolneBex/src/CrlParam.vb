@@ -725,8 +725,6 @@ Public Class CrlParam
         _ParRowList(DGW_Param.Rows(DGW_Param.CurrentCellAddress.Y).Index()) = CType(e, SendEventArgsParm).par
 
         Select Case DGW_Param.Rows(DGW_Param.CurrentCellAddress.Y).Cells(dgw_fields_types.IDX_VARTYPE).Value
-            Case enFrm_Var_type.FRM_VAR_TP_FLOAT
-                DGW_Param.Rows(DGW_Param.CurrentCellAddress.Y).Cells(dgw_fields_types.IDX_VAL_RAW).Value = CType(e, SendEventArgsParm).par.Val
             Case enFrm_Var_type.FRM_VAR_TP_LIN_FNCT
                 DGW_Param.Rows(DGW_Param.CurrentCellAddress.Y).Cells(dgw_fields_types.IDX_VAL_RAW).Value = CType(e, SendEventArgsParm).par.Val_Var_LinFnc
             Case enFrm_Var_type.FRM_VAR_TP_LINT_FNCT
