@@ -61,9 +61,14 @@ Public Module Gui
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Descendants(x)))
     End Function
 
+    ''' <summary>Raises the control's event through its protected On... method (e.g. "OnLeave").</summary>
+    Public Sub Raise(ByVal c As Control, ByVal onMethod As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(onMethod, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {e})
+    End Sub
+
     ''' <summary>A key pressed in the control (its KeyDown handlers run).</summary>
     Public Sub Press(ByVal c As Control, ByVal key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New KeyEventArgs(key)})
+        Raise(c, "OnKeyDown", New KeyEventArgs(key))
     End Sub
 
     ''' <summary>Text typed into the box, then Enter.</summary>

@@ -137,7 +137,7 @@ Public Class MonitorTests
                t.Ckb_ReadBuffered.Checked = False
                ' A time that is no number is set back to 100 ms on leaving the box.
                t.Txb_Time.Text = "abc"
-               GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(t.Txb_Time, {EventArgs.Empty})
+               Raise(t.Txb_Time, "OnLeave", EventArgs.Empty)
                Assert.Equal("100", t.Txb_Time.Text)
                t.Ckb_Logs.Checked = True
                t.Btn_Start.PerformClick()
@@ -186,7 +186,7 @@ Public Class MonitorTests
         Assert.True(BoardStandIn.Log.Split(ControlChars.Lf).Count(Function(l) l.Contains(" Cref0 = ")) >= 22)
         ' A click on the curve sends the fitted curve, as a drag does; then the dialog closes.
         Ui(Sub()
-               GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ed.Cht_Curve, {New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0)})
+               Raise(ed.Cht_Curve, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
                Application.OpenForms.OfType(Of CtrlParam_TpLinFnct_Frm)().First().Close()
            End Sub)
         Dim sent = Ui(Function() ed.Ppar.Val_Var_LinFnc)
