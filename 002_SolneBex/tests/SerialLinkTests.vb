@@ -59,6 +59,18 @@ Public Class SerialLinkTests
     End Sub
 
     <Fact>
+    Public Sub ConnectOnTheShippedSettingsLeavesTheMonitorUnread()
+        ' Cyclic monitor requests would reach the bootloader of a firmware update started next.
+        File.Copy(ShippedSettings, Path.Combine(WorkDir, "data", "App.xmt"), True)
+        Ui(Sub() Main.FileMan.LoadConfig())
+        Dim mark = BoardStandIn.Log.Length
+        Connect(completeSequence:=True)
+        Thread.Sleep(1000)
+        Assert.False(Ui(Function() Main.CrlMonitor.Ckb_Cyclic.Checked))
+        Assert.DoesNotContain("RX ReqMon", BoardStandIn.Log.Substring(mark))
+    End Sub
+
+    <Fact>
     Public Sub DisconnectAndPortWithoutBoardGiveNoConnect()
         Connect()
         Ui(Sub() Main.CrlComm.Button_UnConnect.PerformClick())
