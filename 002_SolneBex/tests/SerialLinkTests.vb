@@ -62,12 +62,22 @@ Public Class SerialLinkTests
     Public Sub ConnectOnTheShippedSettingsLeavesTheMonitorUnread()
         ' Cyclic monitor requests would reach the bootloader of a firmware update started next.
         File.Copy(ShippedSettings, Path.Combine(WorkDir, "data", "App.xmt"), True)
-        Ui(Sub() Main.FileMan.LoadConfig())
-        Dim mark = BoardStandIn.Log.Length
-        Connect(completeSequence:=True)
-        Thread.Sleep(1000)
-        Assert.False(Ui(Function() Main.CrlMonitor.Ckb_Cyclic.Checked))
-        Assert.DoesNotContain("RX ReqMon", BoardStandIn.Log.Substring(mark))
+        ' As before any TCP client, which sets the monitor to poll for the rest of the run.
+        Dim served = Ui(Function() Main.CrlMonitor.SetForAutomatedTest)
+        Try
+            Ui(Sub()
+                   Main.CrlMonitor.SetForAutomatedTest = False
+                   Main.CrlMonitor.Tmr_Monitor.Stop()
+                   Main.FileMan.LoadConfig()
+               End Sub)
+            Dim mark = BoardStandIn.Log.Length
+            Connect(completeSequence:=True)
+            Thread.Sleep(1000)
+            Assert.False(Ui(Function() Main.CrlMonitor.Ckb_Cyclic.Checked))
+            Assert.DoesNotContain("RX ReqMon", BoardStandIn.Log.Substring(mark))
+        Finally
+            Ui(Sub() Main.CrlMonitor.SetForAutomatedTest = served)
+        End Try
     End Sub
 
     <Fact>
