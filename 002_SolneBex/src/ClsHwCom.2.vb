@@ -421,11 +421,14 @@ Partial Public Class ClsHwCom
         Catch ex As System.Exception
             'On error -> Com port closed --> Abort
             If (_MsgEcho) Then _MsgForm.msgRxBad(rx_byte, rx_rows) 'Pas de réponse du périphérique
+            LinReadyToSend_MsgReceived()
+            Throw
         End Try
 
 
-        ' Reached after a decoded reply and after every error caught above, so each
-        ' LinReadyToSend_MsgToBeSend is matched by this call. Only the demo jump bypasses both.
+        ' Reached after a received reply, decoded or not, so each LinReadyToSend_MsgToBeSend is
+        ' matched by this call; a read failure makes the same call in its catch before passing
+        ' the error on. Only the demo jump bypasses both.
         LinReadyToSend_MsgReceived()
 
 lbl_Exit:
