@@ -274,7 +274,7 @@ Partial Public Class ClsHwCom
                             CfgParInfo.pDesc = Text.Encoding.ASCII.GetString(RxBuf, p + 1, nByte)
                             p = p + (nByte + 2)
                         Else
-                            CfgParInfo.pDesc = "descr -> " & pa(Np + Nreq_idx).Name
+                            CfgParInfo.pDesc = Nothing
                             p = p + 1
                         End If
 
@@ -588,7 +588,7 @@ Partial Public Class ClsHwCom
                                 End If
 
                         End Select
-                        pa(Np + Nreq_idx).Descr = CfgParInfo.pDesc
+                        pa(Np + Nreq_idx).Descr = If(CfgParInfo.pDesc, "descr -> " & pa(Np + Nreq_idx).Name)
 
                         ' This runs after the type-specific decoding and after Descr, so it
                         ' receives the finished row.
