@@ -218,7 +218,7 @@ Partial Public Class ClsHwCom
                 End If
                 VarConvert = Val16Str
             Case en_CfgVarType.FRM_VAR_TP_FLOAT
-                Val4Flt = (Convert.ToSingle(RxBuf(i + 0)) << 0 Or Convert.ToSingle(RxBuf(i + 1)) << 8 Or Convert.ToSingle(RxBuf(i + 2)) << 16 Or Convert.ToSingle(RxBuf(i + 3)) << 24)
+                Val4Flt = System.BitConverter.ToSingle(RxBuf, i)
                 VarConvert = Val4Flt
             Case en_CfgVarType.FRM_VAR_TP_INT
                 ' The Int16 result is sign-extended into Val4Int, so 0xFF,0xFF gives -1 rather
@@ -271,6 +271,7 @@ Partial Public Class ClsHwCom
                 Loop
             Catch ex As Exception
                 If _MsgEcho Then _MsgForm.msgRxBad(RxBuf, Nrx)
+                RxLen = 0
             End Try
         End If
         ' When RxLen is 0, no reply is read and 0 is returned.
@@ -291,7 +292,7 @@ Partial Public Class ClsHwCom
                         Loop
                         If _MsgEcho Then _MsgForm.msgRx(RxBuf, Nrx)
                         ' This is only reached when reading succeeds. After an exception, the
-                        ' caller gets the requested RxLen back, not the count read.
+                        ' caller gets the count read so far.
                         RxLen = Nrx
                     Case en_TxRxMode.RX_NO_PROTO_FIXLEN
                         Nrx = 0
@@ -308,6 +309,7 @@ Partial Public Class ClsHwCom
                 End Select
             Catch ex As Exception
                 If _MsgEcho Then _MsgForm.msgRxBad(RxBuf, Nrx)
+                RxLen = Nrx
             End Try
         End If
         ' This runs on every non-demo path, including after a failed read.

@@ -54,6 +54,8 @@ Public Class MonitorTests
         Force("50")
         Pause(800)
         Assert.Equal("12000", ValueOf(els(0)))
+        ' CurrentA is a REAL32 on the wire: the board's 600 mA (12000 / 20) must not read as its raw bits.
+        Assert.Equal("600", ValueOf(els(2)))
         Dim first = ValueOf(els(1))
         Pause(400)
         Assert.NotEqual(first, ValueOf(els(1)))

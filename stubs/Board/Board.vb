@@ -129,6 +129,11 @@ Module BoardMain
         Return BitConverter.GetBytes(v)
     End Function
 
+    ' Monitor and trace samples: a FLOAT (type 7) one goes out as a REAL32, as the host decodes it.
+    Function Sample(id As Byte(), v As Integer) As Byte()
+        Return If(id(0) = 7, BitConverter.GetBytes(CSng(v)), I32(v))
+    End Function
+
     Function I16(b As Byte(), p As Integer) As Integer
         Dim v = b(p) Or (CInt(b(p + 1)) << 8)
         Return If(v >= &H8000, v - &H10000, v) ' signed 16, little-endian
@@ -204,7 +209,7 @@ Module BoardMain
             Case &H1002
                 Dim p As New List(Of Byte) From {CByte(MonIds.Count)}
                 UpdateTemp()
-                For Each id In MonIds : p.AddRange(id) : p.AddRange(I32(MonValue(id, Ms()))) : Next
+                For Each id In MonIds : p.AddRange(id) : p.AddRange(Sample(id, MonValue(id, Ms()))) : Next
                 Reply(&H1003, p, "ReqMonReply")
             Case &H2000
                 TrIds = Ids(f, 9, f(8)) : TrPeriod = Math.Max(1, f(6) Or (CInt(f(7)) << 8)) : TrStart = Ms()
@@ -365,7 +370,7 @@ Module BoardMain
         If n >= TrIds.Count Then Nack(6, "ERR__NO_ILL_ADD: no trace " & n) : Return
         Dim p As New List(Of Byte) From {CByte(n)}
         p.AddRange(TrIds(n)) : p.Add(16) : p.Add(0)
-        For k = off To off + 15 : p.AddRange(I32(If(k < TrBuf(n).Count, TrBuf(n)(k), 0))) : Next
+        For k = off To off + 15 : p.AddRange(Sample(TrIds(n), If(k < TrBuf(n).Count, TrBuf(n)(k), 0))) : Next
         Reply(&H2003, p, "GetTraceReply", "trace " & n & " samples " & off & ".." & off + 15 & " of " & TrBuf(n).Count)
     End Sub
 
