@@ -391,7 +391,10 @@ Partial Public Class ClsHwCom
         Buffer(3) = &H0
 
         ' Command 0x02 followed by a three-byte address of 0 reads the first row of the target.
-        MsgTxRx(Buffer, 4, RxBuffer, (page * 3), en_TxRxMode.RX_NO_PROTO_XXLEN, 100, 500)
+        If MsgTxRx(Buffer, 4, RxBuffer, (page * 3), en_TxRxMode.RX_NO_PROTO_XXLEN, 100, 500) < 6 Then
+            _MsgRich.AppendText("Target not responding " & vbCrLf)
+            Exit Sub
+        End If
 
         vs = RxBuffer(2).ToString("X2")
         vs &= RxBuffer(1).ToString("X2")
@@ -435,7 +438,7 @@ Partial Public Class ClsHwCom
             ' reserves rows 85 and 86. All reservations happen after the data is inserted and
             ' before FormatData.
             For EEIndex = ByAddr To ByAddr + EELen - 1 Step 2048
-                MemoryMap(EEIndex / 2048).reserve(EEIndex, (2048 - 1))
+                MemoryMap(EEIndex \ 2048).reserve(EEIndex, (2048 - 1))
             Next
             _MsgRich.AppendText("Preserve EE Data Area" & Format(ByAddr, "X") & " to " & Format(ByAddr + EELen, "X") & vbCrLf)
 
@@ -501,7 +504,7 @@ Partial Public Class ClsHwCom
             ' Every address in the range gets "FFFF", the erased state of flash, stepping by 2 as
             ' in the memory map. The row index is the address divided by 2048.
             For I = ByAddr To (ByAddr + ByLen) - 1 Step 2
-                ret = MemoryMap(CType(I / 2048, Integer)).InsertData(I, "FFFF")
+                ret = MemoryMap(CType(I \ 2048, Integer)).InsertData(I, "FFFF")
             Next
             _MsgRich.ScrollToCaret()
             ' osservo write in flash
@@ -538,7 +541,7 @@ Partial Public Class ClsHwCom
 
             If FrmBootUpdate.Cbx_PresEEData.Checked Then
                 For EEIndex = ByAddr To ByAddr + ByLen - 1 Step 2048
-                    MemoryMap(EEIndex / 2048).reserve(EEIndex, (2048 - 1))
+                    MemoryMap(EEIndex \ 2048).reserve(EEIndex, (2048 - 1))
                 Next
                 _MsgRich.AppendText("Preserve EE Data Area" & Format(ByAddr, "X") & " to " & Format(ByAddr + ByLen, "X") & vbCrLf)
 
@@ -586,7 +589,7 @@ Partial Public Class ClsHwCom
         Dim tmp As UShort
         Dim DimPage As Integer
         Dim Buffer(100) As Byte
-        Dim Rd(100) As Byte
+        Dim Rd(4096) As Byte
 
 
         Select Case SelectDevice.Family
@@ -610,14 +613,14 @@ Partial Public Class ClsHwCom
         Buffer(2) = CType((tmp >> 8) And &HFF, Byte)
         Buffer(3) = CType((tmp >> 0) And &HFF, Byte)
 
-        Dim CmdLen As Integer = 1 'inserire il numero 1 il comando
+        Dim CmdLen As Integer = 4 'comando e tre byte di indirizzo
 
         'invio e ricezione Msg
 
 
         k = MsgTxRx(Buffer, CmdLen, Rd, DimPage * 3, en_TxRxMode.RX_NO_PROTO_FIXLEN, 100, 2000)
         Try
-            ' Each pass prints the address and 15 bytes, with i advanced inside the body as well
+            ' Each pass prints the address and 16 bytes, with i advanced inside the body as well
             ' as by Next.
             For i = 0 To DimPage * 3 - 1
                 _MsgRich.AppendText(CType(tmp, String) & " ")
@@ -636,6 +639,7 @@ Partial Public Class ClsHwCom
                 _MsgRich.AppendText(CType(Rd(i), String)) : i += 1
                 _MsgRich.AppendText(CType(Rd(i), String)) : i += 1
                 _MsgRich.AppendText(CType(Rd(i), String)) : i += 1
+                _MsgRich.AppendText(CType(Rd(i), String))
                 _MsgRich.AppendText(vbCrLf)
                 tmp += 4 * 2
             Next
