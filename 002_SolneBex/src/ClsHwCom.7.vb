@@ -641,12 +641,16 @@ Partial Public Class ClsHwCom
         txBuf(1) = CByte(addr And 255)
         txBuf(2) = CByte((addr >> 8) And 255)
         txBuf(3) = CByte((addr >> 0) And 255)
-        Dim txLen As Integer = 1
+        Dim txLen As Integer = 4
         ' Asks for rowSize * 2 = 32 reply bytes into the 101-byte rxBuf, so every index the loop
         ' reads below is in range.
         ret = MsgTxRx(txBuf, txLen, rxBuf, rowSize * 2, en_TxRxMode.RX_NO_PROTO_FIXLEN, 100, 2000)
-        ' Any exception while formatting is swallowed, so a partial dump can be left in the box
-        ' without an error being shown.
+        If ret < rowSize * 2 Then
+            _MsgRich.AppendText("Read EE error " & CStr(ret) & vbCrLf)
+            Exit Sub
+        End If
+        ' Any exception while formatting is reported in the box after whatever partial dump was
+        ' already written.
         Try
             ' The body advances i fifteen times and Next adds one more, so each pass consumes 16
             ' bytes. Over 0..31 that gives two lines, and addr steps by 16 per line.
@@ -688,6 +692,7 @@ Partial Public Class ClsHwCom
             Next
             _MsgRich.ScrollToCaret()
         Catch ex As Exception
+            _MsgRich.AppendText("Read EE error: " & ex.Message & vbCrLf)
         End Try
     End Sub
 
