@@ -45,7 +45,7 @@ Public Class ClsLogs
         If Folder_Log.StartsWith("\") Then
             Folder_Log = My.Application.Info.DirectoryPath & Folder_Log
         End If
-        If Not Folder_Log.LastIndexOf("\") Then
+        If Not Folder_Log.EndsWith("\") Then
             Folder_Log = Folder_Log & "\"
         End If
         ' Write opens files in this folder without checking for it, so it must exist before the
@@ -147,7 +147,7 @@ Public Class ClsLogs
         ' Once the day file passes Max_Kbytes (1024 KB by default), lines go to a file whose name
         ' adds the hour and minute.
         If Max_Kbytes > 0 AndAlso (File.Length / 1024 > Max_Kbytes) Then
-            Format_name = Format_name & "_hh_mm"
+            Format_name = Format_name & "_HH_mm"
             File.Close()
             File = New FileStream(Folder_Log & Format(Now(), Format_name) & Format_ext, FileMode.Append, FileAccess.Write, FileShare.ReadWrite)
             Info_File = New FileInfo(File.Name)
@@ -168,9 +168,9 @@ Public Class ClsLogs
         If Param Is Nothing Then
             ' Field order must match label_tab: date, section, description, then any extra
             ' parameters.
-            New_log = "[" & Format(Now(), "dd-MM-yyyy hh:mm:ss") & "]" & Delimiter_Log & Section.ToUpper & Delimiter_Log & Description
+            New_log = "[" & Format(Now(), "dd-MM-yyyy HH:mm:ss") & "]" & Delimiter_Log & Section.ToUpper & Delimiter_Log & Description
         Else
-            New_log = "[" & Format(Now(), "dd-MM-yyyy hh:mm:ss") & "]" & Delimiter_Log & Section.ToUpper & Delimiter_Log & Description & Delimiter_Log & Join(Param, Delimiter_Log)
+            New_log = "[" & Format(Now(), "dd-MM-yyyy HH:mm:ss") & "]" & Delimiter_Log & Section.ToUpper & Delimiter_Log & Description & Delimiter_Log & Join(Param, Delimiter_Log)
         End If
         ' The network copy is sent before the file write, so it goes out even if the file write
         ' fails.
@@ -183,6 +183,7 @@ Public Class ClsLogs
             W_Stream.WriteLine(New_log)
             W_Stream.Close()
             File.Close()
+            Return True
         Catch ex As Exception
             'nn loggabile
         End Try
@@ -201,6 +202,7 @@ Public Class ClsLogs
 
         Catch ex As Exception
             Debug.Print(ex.Message)
+            udpClient.Close()
             Return False
         End Try
     End Function
