@@ -28,7 +28,7 @@ Public Class Cls_Recorder
                 _stream.WriteLine(Now & " ;" + str0)
                 _stream.Flush()
             Catch ex As Exception
-
+                Throw
             End Try
 
 
@@ -47,7 +47,7 @@ Public Class Cls_Recorder
                 _RecFileName = Filename
                 _store = True
             Catch ex As Exception
-
+                Throw
             End Try
         End Sub
 

@@ -135,22 +135,28 @@ Public Class CltTraceGph
                 Trace.AddSampleToTrace(nSample)
             Next
             If Ckb_Logs.Checked Then
-                Dim LogMess As String = ""
-                ' The header is written once per run, with the same filter and order as the value
-                ' rows so the columns line up. Start and Stop reset the flag, so the next run
-                ' opens a new recorder.
-                If _LogHeadsToDo Then
+                Try
+                    Dim LogMess As String = ""
+                    ' The header is written once per run, with the same filter and order as the value
+                    ' rows so the columns line up. Start and Stop reset the flag, so the next run
+                    ' opens a new recorder.
+                    If _LogHeadsToDo Then
+                        For Each Trace As CrlMonitorElm In _TraceClt
+                            If Trace.MonRowReq.Active Then LogMess += (Trace.MonRowReq.Mon.Name & " ;")
+                        Next
+                        Logs = New Cls_Recorder("Trace", "Trace", LogMess)
+                        _LogHeadsToDo = False
+                    End If
+                    LogMess = ""
                     For Each Trace As CrlMonitorElm In _TraceClt
-                        If Trace.MonRowReq.Active Then LogMess += (Trace.MonRowReq.Mon.Name & " ;")
+                        If Trace.MonRowReq.Active Then LogMess += Trace.GetSampleTraceVal.ToString & " ;"
                     Next
-                    Logs = New Cls_Recorder("Trace", "Trace", LogMess)
-                    _LogHeadsToDo = False
-                End If
-                LogMess = ""
-                For Each Trace As CrlMonitorElm In _TraceClt
-                    If Trace.MonRowReq.Active Then LogMess += Trace.GetSampleTraceVal.ToString & " ;"
-                Next
-                Logs.RegDataOnStorage(LogMess)
+                    Logs.RegDataOnStorage(LogMess)
+                Catch ex As Exception
+                    ' The recorder could not open or write the log: logging stops and the user is told.
+                    Ckb_Logs.Checked = False
+                    MsgBox("Log stopped: " & ex.Message, MsgBoxStyle.Exclamation)
+                End Try
             End If
         End If
 

@@ -151,35 +151,41 @@ Public Class CrlMonitor
 
         'Dump monitor in the log file
         If Ckb_Logs.Checked Then
+            Try
 
-            'Build string heads
-            Dim LogString As String = ""
-            ' The header row is built once per log session. Later ticks only append values.
-            If _LogHeadsToDo Then
+                'Build string heads
+                Dim LogString As String = ""
+                ' The header row is built once per log session. Later ticks only append values.
+                If _LogHeadsToDo Then
+                    For Each MonElm As CrlMonitorElm In _MonClt
+                        If MonElm.MonRowReq.Active Then
+                            LogString &= MonElm.MonRowReq.Mon.Name & " ;"
+                        End If
+                    Next
+
+                    'Start log record
+                    Logs = New Cls_Recorder("Monitor", "Monitor", LogString)
+                    _LogHeadsToDo = False
+                End If
+
+                'Rebuild strings everytime before writing
+                LogString = ""
                 For Each MonElm As CrlMonitorElm In _MonClt
+                    ' This uses the same Active filter as the header, so values stay aligned with
+                    ' their columns.
                     If MonElm.MonRowReq.Active Then
-                        LogString &= MonElm.MonRowReq.Mon.Name & " ;"
+                        LogString &= MonElm.MonRowReq.Mon.Units.ValFormatted(MonElm.GetSample) & " ;"
                     End If
                 Next
 
-                'Start log record
-                Logs = New Cls_Recorder("Monitor", "Monitor", LogString)
-                _LogHeadsToDo = False
-            End If
-
-            'Rebuild strings everytime before writing
-            LogString = ""
-            For Each MonElm As CrlMonitorElm In _MonClt
-                ' This uses the same Active filter as the header, so values stay aligned with
-                ' their columns.
-                If MonElm.MonRowReq.Active Then
-                    LogString &= MonElm.MonRowReq.Mon.Units.ValFormatted(MonElm.GetSample) & " ;"
-                End If
-            Next
-
-            ' Logs is always assigned before this line, because _LogHeadsToDo starts True and is
-            ' set again whenever logging is re-enabled.
-            Logs.RegDataOnStorage(LogString)
+                ' Logs is always assigned before this line, because _LogHeadsToDo starts True and is
+                ' set again whenever logging is re-enabled.
+                Logs.RegDataOnStorage(LogString)
+            Catch ex As Exception
+                ' The recorder could not open or write the log: logging stops and the user is told.
+                Ckb_Logs.Checked = False
+                MsgBox("Log stopped: " & ex.Message, MsgBoxStyle.Exclamation)
+            End Try
         End If
 
     End Sub
