@@ -59,7 +59,7 @@ Public Class CrlComm
                 ' example, in "USB Serial Port (COM12)", j = 17 becomes 20, k = 25, and the result
                 ' is 12.
                 For i = 0 To ports.Length - 1
-                    j = com.IndexOf(ports(i))
+                    j = com.IndexOf(ports(i) & ")")
                     If j >= 0 Then
                         j = j + 3
                         k = com.IndexOf(")", j - 3)
@@ -72,6 +72,8 @@ Public Class CrlComm
 
             End Try
         Next
+        collection.Dispose()
+        searcher.Dispose()
 
         ' The control starts disconnected, so Connect covers the hidden Disconnect button.
         Button_Connect.Height = Button_UnConnect.Bottom - Button_Connect.Top
@@ -97,11 +99,11 @@ Public Class CrlComm
     Public Sub AppSetting(ByVal AppSet As ClsStoreApp_Com)
         Try
             ' The list is sorted by name, so a saved index picks whatever port now sits at that
-            ' position. An index out of range throws, and the autoconnect settings below are then
-            ' not restored either.
-            Me.cboCOM.SelectedIndex = AppSet.ComComNum
+            ' position. An index out of range throws, after the autoconnect settings above have
+            ' been restored.
             Chk_Autoconnect.Checked = AppSet.AutoDiscovery
             _StateReqConn = AppSet.AutoDiscovery
+            Me.cboCOM.SelectedIndex = AppSet.ComComNum
         Catch ex As Exception
 
         End Try
@@ -359,7 +361,7 @@ Public Class CrlComm
             Try
                 com = smo("Name")
                 For i = 0 To ports.Length - 1
-                    j = com.IndexOf(ports(i))
+                    j = com.IndexOf(ports(i) & ")")
                     If j >= 0 Then
                         j = j + 3
                         k = com.IndexOf(")", j - 3)
@@ -373,6 +375,8 @@ Public Class CrlComm
 
             End Try
         Next
+        collection.Dispose()
+        searcher.Dispose()
 
 
     End Sub

@@ -45,6 +45,10 @@ Namespace System.Management
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return Items.GetEnumerator()
         End Function
+
+        ''' <summary>Nothing to release: the entries are plain objects.</summary>
+        Public Sub Dispose()
+        End Sub
     End Class
 
     Public Class ManagementObjectSearcher
@@ -67,6 +71,10 @@ Namespace System.Management
             Next
             Return result
         End Function
+
+        ''' <summary>Nothing to release: no WMI connection is held.</summary>
+        Public Sub Dispose()
+        End Sub
     End Class
 
 End Namespace
