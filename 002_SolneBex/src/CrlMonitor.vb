@@ -133,8 +133,9 @@ Public Class CrlMonitor
         'non funziona, forse è un bug ma sembra in uso
         If SetForAutomatedTest = True Then Tmr_Monitor.Enabled = True : Tmr_Monitor.Interval = 100
 
-        ' The monitor set may have changed, so the next logged tick opens a new log with fresh
-        ' headers.
+        ' The monitor set may have changed, so the open log is closed and the next logged tick
+        ' opens a new log with fresh headers.
+        If Ckb_Logs.Checked AndAlso Not _LogHeadsToDo Then Logs.Close()
         _LogHeadsToDo = True
 
     End Sub
@@ -146,7 +147,7 @@ Public Class CrlMonitor
     Private Sub Tmr_Monitor_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Tmr_Monitor.Tick
         ' The request comes before logging so the log row holds this tick's samples.
         If vCom.Cmd_ReqMon(_MonClt) <> ClsHwCom.en_CommErr.CommOK Then
-
+            Exit Sub
         End If
 
         'Dump monitor in the log file
@@ -218,7 +219,7 @@ Public Class CrlMonitor
     ''' <remarks></remarks>
     Private Sub Cbx_Conversion_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cbx_Conversion.SelectedIndexChanged
         'Una per una applica le conversioni ai monitor per il formatting
-        If _MonRow IsNot Nothing Then
+        If _MonRow IsNot Nothing AndAlso Cbx_Conversion.SelectedIndex >= 0 Then
             For Each Mon As ClsHwCom.Stc_MonRow In _MonRow
                 ' The index is used directly as the enum value, which holds only while the enum
                 ' values run 0, 1, 2… in GetValues order.
