@@ -481,9 +481,10 @@ Public Class CrlMonitorElm
                 width = newWidth
             End If
         Next
+        g.Dispose()
 
         ' Overrides the designer's DropDownWidth of 100 each time the list opens.
-        senderComboBox.DropDownWidth = width
+        senderComboBox.DropDownWidth = Math.Max(width, 1)
 
     End Sub
 End Class
