@@ -255,7 +255,9 @@ Public Class CtrlParam_TpLinFnct
         Set(ByVal value As ClsHwCom.Stc_ParRow)
             MyBase.Ppar = value
             _Val = value.Val_Var_LinFnc
+            isLoading = True
             PValVarLinear = Ppar.Val_Var_LinFnc
+            isLoading = False
             MyBase.Ppar = value
         End Set
     End Property
@@ -646,6 +648,7 @@ Public Class CtrlParam_TpLinFnct
 
         ' clear linea guida
         Cht_Curve.Series(DESIDERATA).Points.Clear()
+        If Limit_min = 0 And Limit_max = 0 Then Exit Sub
 
         ' loop di punti di reference
 
@@ -653,14 +656,14 @@ Public Class CtrlParam_TpLinFnct
             ' The step is the span divided by 200. X is converted to a percentage of the limit on
             ' each side.
             For xx = Limit_min To Limit_max Step (Math.Abs(Limit_min) + Math.Abs(Limit_max)) / 200
-                Cht_Curve.Series(DESIDERATA).Points.AddXY(xx * X_GRAPH / Math.Abs(Limit_max), fnc_x_to_y_Ref(xx))
+                Cht_Curve.Series(DESIDERATA).Points.AddXY(xx * X_GRAPH / Math.Abs(Limit_max), fnc_x_to_y_Ref(xx * Y_SCALE / Math.Abs(Limit_max)))
             Next
         Else
             For xx = Limit_min To Limit_max Step (Math.Abs(Limit_min) + Math.Abs(Limit_max)) / 200
                 If xx < 0 Then
-                    Cht_Curve.Series(DESIDERATA).Points.AddXY(xx * X_GRAPH / Math.Abs(Limit_min), fnc_x_to_y_Ref(xx))
+                    Cht_Curve.Series(DESIDERATA).Points.AddXY(xx * X_GRAPH / Math.Abs(Limit_min), fnc_x_to_y_Ref(xx * Y_SCALE / Math.Abs(Limit_min)))
                 Else
-                    Cht_Curve.Series(DESIDERATA).Points.AddXY(xx * X_GRAPH / Math.Abs(Limit_max), fnc_x_to_y_Ref(xx))
+                    Cht_Curve.Series(DESIDERATA).Points.AddXY(xx * X_GRAPH / Math.Abs(Limit_max), fnc_x_to_y_Ref(xx * Y_SCALE / Math.Abs(Limit_max)))
                 End If
             Next
         End If
@@ -810,7 +813,7 @@ Public Class CtrlParam_TpLinFnct
     '/*****************************************************************************/
     '
     '/*****************************************************************************/
-    Private Sub Txb_ModifyValue(ByVal sender As Object, ByVal check As Boolean, ByRef val_variable As Single, ByRef min As Integer, ByVal max As Integer)
+    Private Sub Txb_ModifyValue(ByVal sender As Object, ByRef check As Boolean, ByRef val_variable As Single, ByRef min As Integer, ByVal max As Integer)
         ' Callers pass Integer fields and DataPoint.XValue as val_variable. VB converts the value
         ' on entry and copies it back on return.
         Dim TempTextBox As TextBox = CType(sender, TextBox)
@@ -876,10 +879,10 @@ Public Class CtrlParam_TpLinFnct
     Private Sub Txb_limitMax_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txb_limitMax.Leave
 
         Txb_ModifyValue(sender, Limit_max_check, Limit_max, MIN_LIMIT_MAX, MAX_LIMIT_MAX)
-        DrawCurveReferences()
         DrawGuideLines()
-        Calc_poli()
         DrawReferenceLines()
+        Calc_poli()
+        DrawCurveReferences()
         UpdateValuesLines()
     End Sub
     Private Sub Txb_reference_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txb_reference.Leave
@@ -892,7 +895,7 @@ Public Class CtrlParam_TpLinFnct
             Dim refPoint As DataPoint
             refPoint = Cht_Curve.Series(objectToMove.foundedObject).Points(objectToMove.pointIndex)
 
-            Txb_ModifyValue(sender, Reference_check, refPoint.XValue, MIN_LIMIT_MIN, MAX_LIMIT_MAX)
+            Txb_ModifyValue(sender, Reference_check, refPoint.XValue, -X_GRAPH, X_GRAPH)
 
             ' i valori del cursore sono impostati a Pixel e quindi bisogna riconvertirli impostando
             ' i valori del singolo punto
@@ -949,7 +952,7 @@ Public Class CtrlParam_TpLinFnct
         If (objectToMove.foundedObject = NO_CURVE_SELECTED) Or CrlMonitorElm_Y.Txb_Mon.Text = "" Then Exit Sub
         ' The reference percentage is scaled by 24000 / 100, so 50 becomes 12000.
         Dim monitor_value As Single = Txb_reference.Text * 24000 / 100
-        FrmMain.CrlMonitor.SetReference(True, 0, monitor_value)
+        ForceOn(monitor_value)
         ' This blocks the UI thread for 2 s between setting the reference and taking the sample.
         ' No messages are processed meanwhile.
         Thread.Sleep(2000)
@@ -998,6 +1001,14 @@ Public Class CtrlParam_TpLinFnct
                 ' Points(NumSamples) must exist in both series. Points dragged across zero change
                 ' the counts, and nothing here catches the resulting exception.
                 Timer_AutRead_Count = NumSamples
+                If Ckb_positiveOnly.Checked Then
+                    Timer_AutRead_Count = 0
+                    tempMonVal = Cht_Curve.Series(POSITIVE_CURVE_INDEX).Points(Timer_AutRead_Count).XValue * Y_SCALE / X_GRAPH
+                    tempMonVal = tempMonVal * 0.7324442274239327
+                    ForceOn(tempMonVal)
+                    Timer_AutRead_State = 3
+                    Return
+                End If
                 ' rilevazione valore monitor
                 tempMonVal = Cht_Curve.Series(NEGATIVE_CURVE_INDEX).Points(Timer_AutRead_Count).XValue * Y_SCALE / X_GRAPH
                 ' Every forced value is scaled by this factor. For example, X = -100 becomes
@@ -1351,6 +1362,7 @@ Public Class CtrlParam_TpLinFnct
     Private Sub Cmb_plynomial_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cbx_plynomial.SelectedIndexChanged
         ' During Load this handler fires from Load_parameters, and isLoading stops the send.
         _Val.Active = Cbx_plynomial.SelectedIndex
+        If isLoading Then Exit Sub
         Calc_poli()
         DrawCurveReferences()
         UpdateValuesLines()
@@ -1361,6 +1373,7 @@ Public Class CtrlParam_TpLinFnct
     ''' </summary>
     Private Sub Cbx_type_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cbx_type.SelectedIndexChanged
         _Val.Type = Cbx_type.SelectedIndex
+        If isLoading Then Exit Sub
         Calc_poli()
         DrawCurveReferences()
         UpdateValuesLines()
