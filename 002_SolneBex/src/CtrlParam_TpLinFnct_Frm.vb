@@ -20,7 +20,7 @@ Public Class CtrlParam_TpLinFnct_Frm
             _Ct = Ct
         End If
 
-        ' Saved so releaseCtrl can restore the editor's size and top.
+        ' Saved so releaseCtrl can restore the editor's size and position.
         _Height = _Ct.Height
         _Width = _Ct.Width
         _Left = _Ct.Left
@@ -52,6 +52,7 @@ Public Class CtrlParam_TpLinFnct_Frm
         _Ct.Height = _Height
         _Ct.Width = _Width
         _Ct.Top = _Top
+        _Ct.Left = _Left
         _Ct.Cht_Curve.Visible = False
         _Ct.CrlMonitorElm_X.Visible = False
         _Ct.CrlMonitorElm_Y.Visible = False
