@@ -514,7 +514,7 @@ Public Class CtrlParam_TpLinTFnct
             Cht_Curve.Series(NEGATIVE_CURVE_INDEX).Points.Clear()
             For a = 0 To -NumSamples Step -1
                 Dim b As Double
-                b = 24000 / NumSamples * a
+                b = 100 / NumSamples * a
                 Cht_Curve.Series(NEGATIVE_CURVE_INDEX).Points.AddXY(a * 100 / NumSamples, fnc_x_to_y_Ref(b))
             Next
 
@@ -539,7 +539,7 @@ Public Class CtrlParam_TpLinTFnct
             Cht_Curve.Series(POSITIVE_ADJUSTED_INDEX).Points.Clear()
 
             If Not Ckb_positiveOnly.Checked Then
-                For lin_n = _Val.Npts_n - 1 To 0
+                For lin_n = _Val.Npts_n - 1 To 0 Step -1
                     Cht_Curve.Series(NEGATIVE_ADJUSTED_INDEX).Points.AddXY(_Val.yn(lin_n) * 100 / X_SCALE, _Val.xn(lin_n) * 100 / X_SCALE)
                 Next
             End If
@@ -561,7 +561,7 @@ Public Class CtrlParam_TpLinTFnct
             Cht_Curve.Series(POSITIVE_CURVE_INDEX).Points.Clear()
 
             If Not Ckb_positiveOnly.Checked Then
-                For lin_n = _Val.Npts_n - 1 To 0
+                For lin_n = _Val.Npts_n - 1 To 0 Step -1
                     Cht_Curve.Series(NEGATIVE_CURVE_INDEX).Points.AddXY(_Val.xn(lin_n) * 100 / X_SCALE, _Val.yn(lin_n) * 100 / X_SCALE)
                 Next
             End If
@@ -583,7 +583,7 @@ Public Class CtrlParam_TpLinTFnct
 
 
             If Not Ckb_positiveOnly.Checked Then
-                For i = Cht_Curve.Series(NEGATIVE_CURVE_INDEX).Points.Count - 1 To 0
+                For i = Cht_Curve.Series(NEGATIVE_CURVE_INDEX).Points.Count - 1 To 0 Step -1
                     Cht_Curve.Series(NEGATIVE_CURVEADJ_INDEX).Points.AddXY(Cht_Curve.Series(NEGATIVE_CURVE_INDEX).Points(i).YValues(0), Cht_Curve.Series(NEGATIVE_ADJUSTED_INDEX).Points(i).XValue)
                 Next
             End If
@@ -612,7 +612,7 @@ Public Class CtrlParam_TpLinTFnct
             Cht_Curve.Series(POSITIVE_ADJUSTED_INDEX).Points.Clear()
 
             If Not Ckb_positiveOnly.Checked Then
-                For lin_n = _Val.Npts_n - 1 To 0
+                For lin_n = _Val.Npts_n - 1 To 0 Step -1
                     Cht_Curve.Series(NEGATIVE_ADJUSTED_INDEX).Points.AddXY(_Val.yn(lin_n) * 100 / X_SCALE, _Val.xn(lin_n) * 100 / X_SCALE)
                 Next
             End If
@@ -752,7 +752,7 @@ Public Class CtrlParam_TpLinTFnct
 
     Private Sub Txb_reference_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txb_reference.Leave
         'Reference
-        If objectToMove.foundedObject <> NEGATIVE_CURVE_INDEX Or objectToMove.foundedObject <> POSITIVE_CURVE_INDEX Then
+        If objectToMove.foundedObject <> NEGATIVE_CURVE_INDEX And objectToMove.foundedObject <> POSITIVE_CURVE_INDEX Then
             Exit Sub
         End If
 
