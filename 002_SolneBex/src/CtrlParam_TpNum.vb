@@ -86,6 +86,7 @@ Public Class CtrlParam_TpNum
         Txt_Min.Text = FormatNumber(_Min, _Dec)
         Txt_Max.Text = FormatNumber(_Max, _Dec)
         _Val = Val
+        modrun = False
     End Function
     Public Function ToConverted() As String
 
@@ -109,7 +110,11 @@ Public Class CtrlParam_TpNum
                 ' Bounds are inclusive; out-of-range input raises no event.
                 If tmp <= _Max And tmp >= _Min Then
                     _Val = tmp
-                    _par.Val = _Val * 10 ^ _Dec
+                    If _par.VarType = ClsHwCom.en_CfgVarType.FRM_VAR_TP_FLOAT Then
+                        _par.Val = _Val
+                    Else
+                        _par.Val = _Val * 10 ^ _Dec
+                    End If
                     _par.Val_Converted = FormatNumber(_Val, _Dec)
                     Dim e1 As New SendEventArgsParm(_par)
                     RaiseEvent ValChange(sender, e1)
