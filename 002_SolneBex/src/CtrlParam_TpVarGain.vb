@@ -101,12 +101,8 @@ Public Class CtrlParam_TpVarGain
         End Get
         Set(ByVal refcurve As ClsHwCom.stc_Frm_Var_VarGain)
             ' Setting SelectedIndex can raise SelectedIndexChanged. That recomputes coefficients
-            ' and raises ValChange before the gain and pivot fields below are updated from
-            ' refcurve.
+            ' and raises ValChange, so the gain and pivot fields are updated from refcurve first.
             Me._Val = refcurve
-            If Me.Cbx_CurveType.Items.Count >= CType(refcurve.CurvType, Int16) Then
-                Me.Cbx_CurveType.SelectedIndex = CType(refcurve.CurvType, Int16)
-            End If
             Me.Txb_GainMax.Text = refcurve.GUpperVal
             Me.Txb_GainNmin.Text = refcurve.GLowerNVal
             Me.Txb_GainPmin.Text = refcurve.GLowerPVal
@@ -118,6 +114,12 @@ Public Class CtrlParam_TpVarGain
             VPpoint = refcurve.PVpoint
             Me.Txb_NVpoint.Text = refcurve.NVpoint
             Me.Txb_PVpoint.Text = refcurve.PVpoint
+            If Me.Cbx_CurveType.Items.Count >= CType(refcurve.CurvType, Int16) Then
+                Me.Cbx_CurveType.SelectedIndex = CType(refcurve.CurvType, Int16)
+            End If
+            Calc_poli()
+            SetScaleLimits()
+            drawcurve()
             ' Values loaded from the board do not count as user edits.
             modrunGainMax = False
             modrunGainNmin = False
@@ -719,10 +721,10 @@ Public Class CtrlParam_TpVarGain
     Private Sub Txb_ModifyValue(SendToBoard As Boolean, sender As Object, ByRef checkValue As Boolean, ByRef parameter As Single, ByRef val_variable As Single, max As Integer, min As Integer)
         Dim tbOb = DirectCast(sender, TextBox)
         If Not IsNumeric(tbOb.Text) Then
-            ' An empty box sets the field to 0, but the conversion below then throws. No
-            ' recalculation or ValChange follows, and the box shows 0.
+            ' An empty box sets the field to 0 and is then applied as the value 0.
             If tbOb.Text = "" Then
                 parameter = 0
+                tbOb.Text = "0"
             Else
                 ' Other non-numeric text is replaced by the current value, and the flag stays set.
                 tbOb.Text = parameter
@@ -789,6 +791,7 @@ Public Class CtrlParam_TpVarGain
     ''' </summary>
     Private Function FindObject(ByVal xPos As Double, ByVal yPos As Double)
         Dim sensitive As Integer = 5
+        objectToMove.foundedOnject = variablesToControl.none
         For Each s As System.Windows.Forms.DataVisualization.Charting.Series In Cht_Gain.Series
             ' The hit box is ±5 units on X and ±5% of the Y axis span on Y. For example, an axis
             ' from 2000 to 12000 gives ±500. Both bounds are strict.
