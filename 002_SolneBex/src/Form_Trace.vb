@@ -3,6 +3,7 @@ Imports System.Windows.Forms.Form
 Public Class Form_Trace
     '----------------------------------------------------------------------------------------------------------------------------------
     Private _Height, _Width, _Top, _Left As Integer
+    Private _Anchor As AnchorStyles
     ''' <summary>
     ''' This is Nothing until Link runs, and Nothing again after releaseCtrl.
     ''' </summary>
@@ -13,7 +14,7 @@ Public Class Form_Trace
         ' memorise le format de la carte
         _Height = _Ct.Height : _Width = _Ct.Width
         ' These saved values are put back by releaseCtrl.
-        _Left = _Ct.Left : _Top = _Ct.Top
+        _Left = _Ct.Left : _Top = _Ct.Top : _Anchor = _Ct.Anchor
         ' ajoute la carte
         Me.Controls.Add(_Ct)
         ' modifie la grandeur du client
@@ -46,7 +47,7 @@ Public Class Form_Trace
     '---------------------------------------------------------------------------------------------------------------------------------
     Private Sub releaseCtrl()
         ' restaure le format de la carte
-        _Ct.Height = _Height : _Ct.Width = _Width : _Ct.Top = _Top : _Ct.Left = _Left
+        _Ct.Height = _Height : _Ct.Width = _Width : _Ct.Top = _Top : _Ct.Left = _Left : _Ct.Anchor = _Anchor
         _Ct.Btn_Zoom.Enabled = True
         _Ct.Lbl_Sec.Top = _Ct.Cht_Sample.Top + _Ct.Cht_Sample.Height * (0.895)
         _Ct.Lbl_Sec.Left = _Ct.Cht_Sample.Left + _Ct.Cht_Sample.Width * (0.78)
