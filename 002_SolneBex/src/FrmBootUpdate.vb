@@ -5,6 +5,7 @@ Imports System.Threading
 Public Class FrmBootUpdate
     Public vCom As ClsHwCom
     Private Flg_abort As Boolean
+    Private Flg_UpdateFailed As Boolean
     Private Sub FrmBootUpdate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Flg_abort = False
         Rich_MsgList.Clear()
@@ -16,20 +17,25 @@ Public Class FrmBootUpdate
 
     Private Sub Btn_UpdateFw_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_UpdateFw.Click
         Flg_abort = False
+        Flg_UpdateFailed = False
         If FrmMain.FileMan.LocalStoreApp.LastFullHexName <> "" Then
 
+            Dim sr As StreamReader = Nothing
             Try
                 ' The file path comes from LastFullHexName, not from the text box, so the two must
                 ' be kept in step.
-                Dim sr As StreamReader = New StreamReader(FrmMain.FileMan.LocalStoreApp.LastFullHexName)
+                sr = New StreamReader(FrmMain.FileMan.LocalStoreApp.LastFullHexName)
                 vCom.Btl_SendHexFile(sr)
                 ' The board is reset and leaves bootloader mode only after the whole file has been
                 ' sent.
                 vCom.Btl_RstAndExit()
                 sr.Close()
                 sr.Dispose()
-            Catch 'All exceptions of type Exception will be caught by this block.
-                ' Do nothing
+            Catch ex As Exception 'All exceptions of type Exception will be caught by this block.
+                Flg_UpdateFailed = True
+                Rich_MsgList.AppendText("Firmware update failed: " & ex.Message & Environment.NewLine)
+            Finally
+                If sr IsNot Nothing Then sr.Dispose()
             End Try
         End If
     End Sub
@@ -66,13 +72,13 @@ Public Class FrmBootUpdate
             Tbx_HexFile.Text = FrmMain.FileMan.LocalStoreApp.LastFullHexName
             Dim FileStream As System.IO.Stream
 
-            FileStream = System.IO.File.Open(FrmMain.FileMan.LocalStoreApp.LastFullHexName, System.IO.FileMode.Open)
             Try
+                FileStream = System.IO.File.Open(FrmMain.FileMan.LocalStoreApp.LastFullHexName, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
+                FileStream.Close()
+                FileStream.Dispose()
             Catch 'All exceptions of type Exception will be caught by this block.
                 ' Do nothing
             End Try
-            FileStream.Close()
-            FileStream.Dispose()
 
         End If
     End Sub
@@ -91,8 +97,8 @@ Public Class FrmBootUpdate
 
     Private Delegate Function AutomatedDownload_CallBack(ByVal FileName As String) As Boolean
     ''' <summary>
-    ''' Runs on the UI thread, marshalling the call when needed. It returns True whenever it runs,
-    ''' because download errors are swallowed.
+    ''' Runs on the UI thread, marshalling the call when needed. It returns False when the hex file
+    ''' could not be sent.
     ''' </summary>
     Public Function AutomatedDownload(ByVal Filename As String) As Boolean
         Dim Result As Boolean
@@ -110,8 +116,9 @@ Public Class FrmBootUpdate
             ' The board must be in bootloader mode before the hex file is sent.
             Btn_BootModeStart_Click(Me, MyEventArgs)
             Btn_UpdateFw_Click(Me, MyEventArgs)
-            Result = True
+            Result = Not Flg_UpdateFailed
         End If
+        Return Result
     End Function
 #End Region
 
