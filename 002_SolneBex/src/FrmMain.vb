@@ -140,8 +140,10 @@ Public Class FrmMain
                 Me.CrlComm.vCom.Cmd_EEStore(ClsHwCom.en_Store.enSTORE_CALIB)
                 Thread.Sleep(300)
                 Dim X As Boolean = False
+                e.Res = SendEventArgsClsSrv.enResult.OK
             Case Else
                 Dim badCode As Boolean = True
+                e.Res = SendEventArgsClsSrv.enResult.NOTOK
         End Select
         Return
     End Sub
@@ -552,6 +554,8 @@ Public Class FrmMain
     Dim xMargin As Single
     Dim yMargin As Single
     Dim simplified As Boolean
+    Private ReadOnly PrintFont10 As New Font("Courier New", 10)
+    Private ReadOnly PrintFont8 As New Font("Courier New", 8)
     Private Sub PrintParameters_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintParameters.BeginPrint
         xMargin = 1
         yMargin = 1
@@ -566,13 +570,13 @@ Public Class FrmMain
 
         If PageNum = 0 Then
             PrintText = Me.Text.Split(":")(1) & vbNewLine
-            e.Graphics.DrawString(PrintText, New Font("Courier New", 10), Brushes.Black, xMargin, yPos)
-            yPos += e.Graphics.MeasureString(PrintText, New Font("Courier New", 8)).Height
+            e.Graphics.DrawString(PrintText, PrintFont10, Brushes.Black, xMargin, yPos)
+            yPos += e.Graphics.MeasureString(PrintText, PrintFont8).Height
             PrintText = "Firmware : " & Me.CrlComm.vCom.VersFw & "; " &
             "Hardware : -" &
             "Parameters Ver : -" & vbNewLine
-            e.Graphics.DrawString(PrintText, New Font("Courier New", 10), Brushes.Black, xMargin, yPos)
-            yPos += e.Graphics.MeasureString(PrintText, New Font("Courier New", 8)).Height
+            e.Graphics.DrawString(PrintText, PrintFont10, Brushes.Black, xMargin, yPos)
+            yPos += e.Graphics.MeasureString(PrintText, PrintFont8).Height
         End If
         PageNum += 1
 
@@ -580,8 +584,8 @@ Public Class FrmMain
             If CrlParam_All.GetMessagesPrintFilter(parCounter) Or Ctlr_Userlevel_Main.ChkUserLevel(Ctlr_Userlevel.enUI_Level.DEVELOPER) Or Ctlr_Userlevel_Main.ChkUserLevel(Ctlr_Userlevel.enUI_Level.PROD) Then
                 If simplified Then PrintText = CrlParam_All.GetMessagePrintSemplified(parAR(parCounter)) Else PrintText = CrlParam_All.GetMessagePrint(parAR(parCounter))
                 parCounter += 1
-                e.Graphics.DrawString(PrintText, New Font("Courier New", 8), Brushes.Black, xMargin, yPos)
-                yPos += e.Graphics.MeasureString(PrintText, New Font("Courier New", 8)).Height
+                e.Graphics.DrawString(PrintText, PrintFont8, Brushes.Black, xMargin, yPos)
+                yPos += e.Graphics.MeasureString(PrintText, PrintFont8).Height
                 If yPos > (PrintParameters.PrinterSettings.DefaultPageSettings.PaperSize.Height - (yMargin * 2) - 200) Then
                     e.HasMorePages = True
                     Return
@@ -741,7 +745,10 @@ Public Class FrmMain
         FullNameFile = FullNameFile & "M" & str_ValveSn.Replace(" ", "_").Replace("/", "_").Replace("\", "_")
         FullNameFile = FullNameFile & "_" & Format(Now, "yy") & str_WeekNumber
         FullNameFile = FullNameFile & ".amt"
-        FileMan.StoreByFileName(FullNameFile, parAR)
+        If Not FileMan.StoreByFileName(FullNameFile, parAR) Then
+            MsgBox("File not saved: " & FullNameFile, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly)
+            Exit Sub
+        End If
         simplified = True
         Dim fileout As String = FullNameFile.Replace(".amt", ".pdf")
         PrintParameters.PrinterSettings.PrintFileName = fileout
