@@ -79,7 +79,12 @@ Namespace My
             If allProcesses.Length > 2 Or (allProcesses.Length > 1 And Run_mode = En_AppRunMode.NORMAL) Then
 
                 Try
-                    AppActivate(allProcesses(0).Id)
+                    For Each p As System.Diagnostics.Process In allProcesses
+                        If p.Id <> proc.Id Then
+                            AppActivate(p.Id)
+                            Exit For
+                        End If
+                    Next
                 Catch ex As Exception
 
                 End Try
