@@ -43,6 +43,8 @@ Public Class ClsFileMng
             LocalStoreApp.Mon.ISet(1) = -1
             LocalStoreApp.Mon.ISet(2) = -1
             LocalStoreApp.Mon.ISet(3) = -1
+        Finally
+            If fileStream IsNot Nothing Then fileStream.Close()
         End Try
         If LocalStoreApp.Com Is Nothing Then LocalStoreApp.Com = New ClsStoreApp_Com
         If LocalStoreApp.Prm Is Nothing Then LocalStoreApp.Prm = New ClsStoreApp_Prm
@@ -257,6 +259,9 @@ Public Class ClsFileMng
                 Try
                     LocalStoreSet = CType(formatter.Deserialize(fs), ClsStoreSet)
                 Catch
+                    fs.Close()
+                    fs.Dispose()
+                    Return eFileResult.FILEERROR
                 End Try
                 fs.Close()
                 fs.Dispose()
@@ -635,11 +640,14 @@ Public Class ClsFileMng
                         formatter.Serialize(fs, LocalStoreSet)
                     Catch ex As Exception
                         Dim errormessage As String = ex.Message
+                        fs.Close()
+                        Return False
                     End Try
                     fs.Close()
                     fs.Dispose()
                 Catch ex As Exception
                     Dim errormessage As String = ex.Message
+                    Return False
                 End Try
                 LocalStoreApp.LastFullCfgName = filename
                 StoreByFileName = True

@@ -215,14 +215,8 @@ Public Class FileTests
         Assert.Equal(ClsFileMng.eFileResult.FILENOTFOUD, missing.Res)
         Assert.Empty(missing.Dialogs)
         File.WriteAllText(Temp("foreign.amt"), "not a parameter file")
-        Dim lost = ""
-        Dim foreign = Load(Temp("foreign.amt"), LoadMode(0, 2), Sub(f)
-                                                                    lost = DirectCast(f, LoadReaultMsgBox).Txb_lost.Text
-                                                                    DirectCast(f, LoadReaultMsgBox).Btn_No.PerformClick()
-                                                                End Sub)
-        Assert.Equal(ClsFileMng.eFileResult.FILENOTCOMPATIBLE, foreign.Res)
-        Assert.StartsWith("Parameters not present on the file:", lost)
-        Assert.Contains("P000 - Valve_Type", lost)
-        Assert.Contains("C000 - R1_VOff", lost)
+        Dim foreign = Load(Temp("foreign.amt"))
+        Assert.Equal(ClsFileMng.eFileResult.FILEERROR, foreign.Res)
+        Assert.Empty(foreign.Dialogs)
     End Sub
 End Class
