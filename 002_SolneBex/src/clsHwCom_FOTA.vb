@@ -172,8 +172,11 @@ Partial Public Class ClsHwCom
                                         For j = 0 To reply.par.Nsample - 1
                                             Select Case reply.par.ID.en_CfgVarType
                                                 Case en_CfgVarType.typeFLOAT, en_CfgVarType.typeFLOATc, en_CfgVarType.typeFLOATp
+                                                    reply.par.value(j) = VarConvert(reply.par.ID.en_CfgVarType, RxMsg, 0 + dataOffset)
                                                 Case en_CfgVarType.typeSINT, en_CfgVarType.typeSINTc, en_CfgVarType.typeSINTp
+                                                    reply.par.value(j) = VarConvert(reply.par.ID.en_CfgVarType, RxMsg, 0 + dataOffset)
                                                 Case en_CfgVarType.typeCHAR, en_CfgVarType.typeCHARc, en_CfgVarType.typeCHARp
+                                                    reply.par.value(j) = VarConvert(reply.par.ID.en_CfgVarType, RxMsg, 0 + dataOffset)
                                                 Case Else
                                                     reply.par.value(j) = VarConvert(reply.par.ID.en_CfgVarType, RxMsg, 0 + dataOffset)
                                             End Select
@@ -227,7 +230,7 @@ Partial Public Class ClsHwCom
                 If Not k.TraceRowReq.Active Then
                     Continue For
                 End If
-                ReDim Preserve k.TraceRowReq.TraceSamples(0 To k.TraceRowReq.TraceSamples.Length + k.TraceRowReq.Nsample - 1)
+                ReDim k.TraceRowReq.TraceSamples(0 To k.TraceRowReq.Nsample - 1)
                 For j = 0 To k.TraceRowReq.Nsample - 1
                     k.TraceRowReq.TraceSamples(j) = j
                 Next
