@@ -133,6 +133,9 @@ Public Class clsParmsFileMng
         End If
 
         ' Overwrites the whole file on each export.
+        If Not m_SW Is Nothing Then
+            m_SW.Close()
+        End If
         m_SW = FileIO.FileSystem.OpenTextFileWriter(m_sPath, False)
         ' scrivo il dialetto: versione
         Dim sMsg As String = "~!~ " & "OBE 10 Configuration File" & " -- Ver: " & MV_PFM_VER
