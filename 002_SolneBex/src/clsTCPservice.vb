@@ -6,6 +6,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
 Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
 
 Public Class clsTCPservice
     Private _stCmd As String     ' Stringa stCmd
@@ -33,6 +34,7 @@ Public Class clsTCPservice
     Private client As System.Net.Sockets.TcpClient
     Private Shared taaknum As Integer = 0
     Private Shared clientThreads As Thread() = New Thread(-1) {}
+    Private clientTaken As New AutoResetEvent(False)
 
     Public Function OnStart(ByRef vCom As ClsHwCom, _
                             ByVal ctlmon As CrlMonitor, _
@@ -58,6 +60,11 @@ Public Class clsTCPservice
 
     End Function
 
+    Private Sub ShowTcpStopped()
+        FrmMsg.Txb_TCPstatus.Text = "TCP Not Run"
+        FrmMsg.Txb_TCPstatus.BackColor = Color.Red
+    End Sub
+
     Private Sub ListenForClients()
         Dim clientThread As Thread
         Try
@@ -73,9 +80,9 @@ Public Class clsTCPservice
                     clientThreads(clientThreads.Length - 1) = clientThread
                     clientThread.SetApartmentState(ApartmentState.MTA)
                     clientThread.Start()
+                    clientTaken.WaitOne()
                 Catch e As Exception
-                    FrmMsg.Txb_TCPstatus.Text = "TCP Not Run"
-                    FrmMsg.Txb_TCPstatus.BackColor = Color.Red
+                    FrmMsg.Invoke(New MethodInvoker(AddressOf ShowTcpStopped))
                     For Each thread As Thread In clientThreads
                         thread.Abort()
                     Next
@@ -90,6 +97,7 @@ Public Class clsTCPservice
         Dim tcpClient As TcpClient
         Dim networkStream As NetworkStream
         tcpClient = client
+        clientTaken.Set()
         networkStream = tcpClient.GetStream()
         Dim bytesFrom(4095) As Byte
         Dim numBytesRead As Integer
@@ -109,19 +117,21 @@ Public Class clsTCPservice
 
 
                 ' Match the command and answer the message
-                _stCmd = System.Text.Encoding.ASCII.GetString(bytesFrom, 0, numBytesRead)
+                Dim stCmd As String = System.Text.Encoding.ASCII.GetString(bytesFrom, 0, numBytesRead)
+                _stCmd = stCmd
                 ' Decode command
-                _stRep = Cmd_Parser(_stCmd)
+                Dim stRep As String = Cmd_Parser(stCmd)
                 Dim abytesToSend As Byte()
                 ' Set string to be sent copying it to bytesToSend
-                abytesToSend = System.Text.Encoding.ASCII.GetBytes(_stRep)
+                abytesToSend = System.Text.Encoding.ASCII.GetBytes(stRep)
                 ' Send the answer to the client
                 networkStream.Write(abytesToSend, 0, abytesToSend.Length)
                 networkStream.Flush()
             Loop
         Catch ex As Exception
+        Finally
+            tcpClient.Close()
         End Try
-        tcpClient.Close()
     End Sub
 
     Public Function rdST() As String
@@ -775,7 +785,7 @@ Public Class clsTCPservice
                                         Rep = "NO; Cmd.Type : Internal = " + strStored
                                     End If
                                 Case "V"
-                                    C2.InType = ClsHwCom.en_Frm_var_type.SEL_TYPE_0_10V
+                                    C2.InType = ClsHwCom.en_Frm_var_type.SEL_TYPE_10_10V
                                     arg.Obj = C2
                                     RaiseEvent ValueParamSet(Me, arg)
                                     If arg.Res Then
@@ -929,6 +939,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, lArg2)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -951,6 +962,7 @@ Public Class clsTCPservice
 
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -972,6 +984,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, lArg2)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -993,6 +1006,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, lArg2)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1016,6 +1030,7 @@ Public Class clsTCPservice
                                 lArg2.Obj = gain
                                 RaiseEvent ValueParamSet(Me, lArg2)
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1040,6 +1055,7 @@ Public Class clsTCPservice
                                 lArg2.Obj = gain
                                 RaiseEvent ValueParamSet(Me, lArg2)
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1065,6 +1081,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, lArg2)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1089,6 +1106,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, lArg2)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1122,6 +1140,7 @@ Public Class clsTCPservice
                                 argvGainS.Obj = gain
                                 RaiseEvent ValueParamSet(Me, argvGainS)
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1158,6 +1177,7 @@ Public Class clsTCPservice
                                 argvGainS.Obj = gain
                                 RaiseEvent ValueParamSet(Me, argvGainS)
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1193,6 +1213,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, argvGainS)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1229,6 +1250,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, argvGainS)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1252,6 +1274,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, lArg2)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
                         Case "CB_V"
@@ -1275,6 +1298,7 @@ Public Class clsTCPservice
                                 RaiseEvent ValueParamSet(Me, lArg2)
 
                             Catch d As Exception
+                                Throw
                             End Try
                             Rep = "OK; Calc Calib " + s(0) + " = " + s(1)
 
@@ -1418,7 +1442,7 @@ Public Class clsTCPservice
                         Case "PROGRAM"
                             Rep = "OK; PROG_READ : " + r(0) + " To " + r(1) & IIf(s.Length > 2, ":" + s(1), "")
                         Case Else
-                            Rep = "OK; PROG_READ : " + r(0) + " = FAILED !"
+                            Rep = "NO; PROG_READ : " + r(0) + " = FAILED !"
                     End Select
 
                 Case Else

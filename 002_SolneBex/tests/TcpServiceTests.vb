@@ -97,6 +97,8 @@ Public Class TcpServiceTests
         Assert.Equal("OK; Calc Calib R1_V = 0,0,10000,20000,0,4000", Send("SET_CALIBRATION : R1_V = 0,0,10000,20000,0,4000"))
         Assert.Equal("OK; R1_VOff = 500; RAW", Send("Read_Parameter : R1_VOff; RAW"))
         Assert.Equal("OK; R1_VCoeff = 1500000; RAW", Send("Read_Parameter : R1_VCoeff; RAW"))
+        ' Too few values store nothing, and the client is told so.
+        Assert.StartsWith("NO;", Send("SET_CALIBRATION : R1_V = 0,0"))
     End Sub
 
     <Fact>
