@@ -681,7 +681,7 @@ Public Class CtrlParam_TpLinTFnct
     ''' are rounded to even (2.5 gives 2, 3.5 gives 4). Only values within min..max are stored and
     ''' sent; otherwise the text shows the old value again.
     ''' </summary>
-    Private Sub Txb_ModifyValue(ByVal sender As Object, ByVal check As Boolean, ByRef val_variable As Single, ByRef min As Integer, ByVal max As Integer)
+    Private Sub Txb_ModifyValue(ByVal sender As Object, ByRef check As Boolean, ByRef val_variable As Single, ByRef min As Integer, ByVal max As Integer)
         Dim value As Double
 
         Dim txb As TextBox
@@ -758,7 +758,7 @@ Public Class CtrlParam_TpLinTFnct
 
         Dim Pos As System.Windows.Forms.DataVisualization.Charting.DataPoint
         Pos = Cht_Curve.Series(objectToMove.foundedObject).Points(objectToMove.pointIndex)
-        Txb_ModifyValue(sender, Reference_check, Pos.XValue, MIN_LIMIT_MIN, MAX_LIMIT_MAX)
+        Txb_ModifyValue(sender, Reference_check, Pos.XValue, -X_GRAPH, X_GRAPH)
 
         ' aggiorna elementi grafici
         Dim PosX As Integer
@@ -830,7 +830,7 @@ Public Class CtrlParam_TpLinTFnct
         Dim vv As Single
         vv = Txb_reference.Text() * X_SCALE / Y_GRAPH
 
-        FrmMain.CrlMonitor.SetReference(True, 0, vv)
+        ForceOn(vv)
         Btn_ReadSingle.Enabled = False
         Timer_AutRead_State = 100
         Timer_AutRead.Interval = 1000 ' attende uno step
