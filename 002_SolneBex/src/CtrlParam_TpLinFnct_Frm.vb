@@ -7,6 +7,7 @@ Public Class CtrlParam_TpLinFnct_Frm
     Private _Width As Integer
     Private _Top As Integer
     Private _Left As Integer
+    Private _Anchor As AnchorStyles
     Private _Ct As CtrlParam_TpLinFnct
     Private _CtP As CtrlParam_TpLinFnct
     Private _CtT As CtrlParam_TpLinTFnct
@@ -20,11 +21,12 @@ Public Class CtrlParam_TpLinFnct_Frm
             _Ct = Ct
         End If
 
-        ' Saved so releaseCtrl can restore the editor's size and position.
+        ' Saved so releaseCtrl can restore the editor's size, position and anchor.
         _Height = _Ct.Height
         _Width = _Ct.Width
         _Left = _Ct.Left
         _Top = _Ct.Top
+        _Anchor = _Ct.Anchor
 
         ' A control has one parent, so this takes it out of its original container.
         Me.Controls.Add(_Ct)
@@ -53,6 +55,7 @@ Public Class CtrlParam_TpLinFnct_Frm
         _Ct.Width = _Width
         _Ct.Top = _Top
         _Ct.Left = _Left
+        _Ct.Anchor = _Anchor
         _Ct.Cht_Curve.Visible = False
         _Ct.CrlMonitorElm_X.Visible = False
         _Ct.CrlMonitorElm_Y.Visible = False

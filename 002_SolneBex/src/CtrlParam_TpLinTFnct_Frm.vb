@@ -5,6 +5,7 @@ Public Class CtrlParam_TpLinTFnct_Frm
     Private _Width As Integer
     Private _Top As Integer
     Private _Left As Integer
+    Private _Anchor As AnchorStyles
 
     Private _Ct As CtrlParam_TpLinTFnct
 
@@ -21,6 +22,7 @@ Public Class CtrlParam_TpLinTFnct_Frm
         _Width = _Ct.Width
         _Left = _Ct.Left
         _Top = _Ct.Top
+        _Anchor = _Ct.Anchor
         'Add graphs object 
         Me.Controls.Add(_Ct)
         _Ct.Height = Me.Height - 87
@@ -52,6 +54,7 @@ Public Class CtrlParam_TpLinTFnct_Frm
         _Ct.Width = _Width
         _Ct.Top = _Top
         _Ct.Left = _Left
+        _Ct.Anchor = _Anchor
 
         ' Set visible false
         _Ct.Cht_Curve.Visible = False

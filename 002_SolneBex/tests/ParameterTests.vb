@@ -100,10 +100,12 @@ Public Class ParameterTests
     Public Sub ZoomOpensTheCurveEditorsDialogAndBringsTheEditorBack()
         Dim editor = Edit("LinFnc_A")
         Dim auto = DirectCast(editor, CtrlParam_TpLinFnct).Btn_AutomaticRead
+        Dim anchor = Ui(Function() editor.Anchor)
         ' The editor is in the dialog, its reading buttons inside the dialog's edges.
         Dim parentInDialog = WithDialog(Of CtrlParam_TpLinFnct_Frm, Boolean)(Sub() Main.CrlParam_All.Btn_Zoom.PerformClick(), Function(f) Descendants(f).Contains(editor) AndAlso f.ClientRectangle.Contains(f.RectangleToClient(auto.RectangleToScreen(auto.ClientRectangle))))
         Assert.True(parentInDialog)
         Assert.Same(Main.CrlParam_All, Ui(Function() editor.Parent))
+        Assert.Equal(anchor, Ui(Function() editor.Anchor))
     End Sub
 
     <Fact>
