@@ -29,8 +29,6 @@ Public Class FrmBootUpdate
                 ' The board is reset and leaves bootloader mode only after the whole file has been
                 ' sent.
                 vCom.Btl_RstAndExit()
-                sr.Close()
-                sr.Dispose()
             Catch ex As Exception 'All exceptions of type Exception will be caught by this block.
                 Flg_UpdateFailed = True
                 Rich_MsgList.AppendText("Firmware update failed: " & ex.Message & Environment.NewLine)
