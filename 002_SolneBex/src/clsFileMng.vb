@@ -235,7 +235,7 @@ Public Class ClsFileMng
     Public Function LoadByFileName(ByVal filename As String, ByRef pa() As Stc_ParRow, _
                                     ByVal demo As Boolean, ByVal mode As Integer) As eFileResult
 
-        Dim formatter As New BinaryFormatter()
+        Dim formatter As New BinaryFormatter() With {.Binder = New ClsStoreSetBinder}
         Dim loadedFileType As eImportType
         Dim loadedTabId As en_CfgTabID
 
@@ -667,4 +667,15 @@ Public Class ClsFileMng
         ByIndex
     End Enum
 
+End Class
+''' <summary>
+''' A parameter set file may come from elsewhere: it may name only this program's own types, so
+''' reading it builds no other object. Its files hold only these.
+''' </summary>
+Friend Class ClsStoreSetBinder
+    Inherits System.Runtime.Serialization.SerializationBinder
+    Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+        If New Reflection.AssemblyName(assemblyName).Name = GetType(ClsStoreSet).Assembly.GetName().Name Then Return GetType(ClsStoreSet).Assembly.GetType(typeName, True)
+        Throw New System.Runtime.Serialization.SerializationException(typeName)
+    End Function
 End Class
