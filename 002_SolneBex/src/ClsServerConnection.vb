@@ -100,8 +100,9 @@ Public Class ClsServerConnection
             data = ReceivedData.Split(";")
             'pos 18 value=x
             strArr = data(1).Split("=")
+            Return strArr(1)
         Catch ex As Exception
-            ' Any send, receive or parse failure yields 0.
+            ' Any send, receive, parse or conversion failure yields 0.
             ReDim strArr(1)
             strArr(1) = "0"
         End Try

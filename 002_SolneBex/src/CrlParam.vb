@@ -604,6 +604,7 @@ Public Class CrlParam
             End If
 
             Ctrl_TP.Dispose()
+            Ctrl_TP = Nothing
         End If
 
         If dgr.SelectedCells.Count <> 0 Then
@@ -891,32 +892,31 @@ Public Class CrlParam
 
 
         ' This also runs for writes made by code (editor callbacks, ValueParamSet,
-        ' SelectionChanged), not only for typed edits. It acts on the current row rather than on
-        ' e.RowIndex.
+        ' SelectionChanged), not only for typed edits. It acts on the row of the changed cell.
         If _EditableCelRun Then
 
 
             ' The VarType cell holds an en_CfgVarType but is compared with enFrm_Var_type numbers,
             ' so both enums must keep matching values. Only types below 16 (FRM_VAR_TP_STRUCT) are
             ' range-checked here. Type 16 itself is handled neither here nor in Ctrl_TPevt.
-            If DGW_Param.Rows(DGW_Param.CurrentCellAddress.Y).Cells(dgw_fields_types.IDX_VARTYPE).Value < enFrm_Var_type.FRM_VAR_TP_STRUCT Then
+            If DGW_Param.Rows(e.RowIndex).Cells(dgw_fields_types.IDX_VARTYPE).Value < enFrm_Var_type.FRM_VAR_TP_STRUCT Then
                 ' A non-numeric raw value makes Convert.ToSingle throw, and nothing in this
                 ' handler catches it.
-                Dim param As Single = Convert.ToSingle(DGW_Param.Rows(DGW_Param.CurrentCellAddress.Y).Cells(dgw_fields_types.IDX_VAL_RAW).Value)
-                Dim vmin As Single = Convert.ToSingle(_ParRowList(_dgw.Rows(_dgw.CurrentCellAddress.Y).Index()).Min)
-                Dim vMax As Single = Convert.ToSingle(_ParRowList(_dgw.Rows(_dgw.CurrentCellAddress.Y).Index()).Max)
+                Dim param As Single = Convert.ToSingle(DGW_Param.Rows(e.RowIndex).Cells(dgw_fields_types.IDX_VAL_RAW).Value)
+                Dim vmin As Single = Convert.ToSingle(_ParRowList(_dgw.Rows(e.RowIndex).Index()).Min)
+                Dim vMax As Single = Convert.ToSingle(_ParRowList(_dgw.Rows(e.RowIndex).Index()).Max)
 
                 ' Both bounds are inclusive. Example: with Min 0 and Max 100, the value 100 is
                 ' stored. The value 150 puts the stored value back in the cell, which fires this
                 ' handler once more with an in-range value.
                 If param >= vmin And param <= vMax Then
-                    _ParRowList(_dgw.Rows(_dgw.CurrentCellAddress.Y).Index()).Val = param
+                    _ParRowList(_dgw.Rows(e.RowIndex).Index()).Val = param
                 Else
-                    DGW_Param.Rows(DGW_Param.CurrentCellAddress.Y).Cells(dgw_fields_types.IDX_VAL_RAW).Value = _ParRowList(_dgw.Rows(_dgw.CurrentCellAddress.Y).Index()).Val
+                    DGW_Param.Rows(e.RowIndex).Cells(dgw_fields_types.IDX_VAL_RAW).Value = _ParRowList(_dgw.Rows(e.RowIndex).Index()).Val
                 End If
                 ' ParmSend is raised for rejected values too; it then carries the previously
                 ' stored parameter.
-                Dim Ev As New SendEventArgsParm(_ParRowList(_dgw.Rows(_dgw.CurrentCellAddress.Y).Index), Ckb_AutoUpdate.Checked)
+                Dim Ev As New SendEventArgsParm(_ParRowList(_dgw.Rows(e.RowIndex).Index), Ckb_AutoUpdate.Checked)
 
                 RaiseEvent ParmSend(sender, Ev)
 

@@ -36,7 +36,7 @@ Public Class FrmMain
         Else
             frmBoot.vCom = CrlComm.vCom
             frmBoot.Show()
-            frmBoot.AutomatedDownload(e.NameParm)
+            e.Res = frmBoot.AutomatedDownload(e.NameParm)
             System.Threading.Thread.Sleep(1000)
             frmBoot.Close()
             Me.CrlComm.CommOpCl(True)

@@ -35,6 +35,7 @@ Public Class clsTCPservice
     Private Shared taaknum As Integer = 0
     Private Shared clientThreads As Thread() = New Thread(-1) {}
     Private clientTaken As New AutoResetEvent(False)
+    Private workFolder As String = Path.GetFullPath(".")
 
     Public Function OnStart(ByRef vCom As ClsHwCom, _
                             ByVal ctlmon As CrlMonitor, _
@@ -53,6 +54,17 @@ Public Class clsTCPservice
         serverSocket.Stop()
         serverSocket.Server.Close()
     End Sub
+
+    ''' <summary>
+    ''' A file a client names is taken only inside the working folder the service started in, which
+    ''' holds the data folder: a relative name resolves there, and one that leads outside it is
+    ''' refused. A file dialog of the program may move the current folder later.
+    ''' </summary>
+    Private Function InWorkFolder(ByVal name As String) As String
+        Dim full As String = Path.GetFullPath(Path.Combine(workFolder, name.Trim("""").Replace("\", Path.DirectorySeparatorChar)))
+        If Not full.StartsWith(workFolder & Path.DirectorySeparatorChar, StringComparison.Ordinal) Then Throw New UnauthorizedAccessException(name)
+        Return full
+    End Function
 
     Public Function Info() As String
 
@@ -1358,7 +1370,7 @@ Public Class clsTCPservice
                         Case "CALIB"
                             Rep = "NO;? PARAM_LOAD : " + c(0) + " From " + c(1)
                         Case "ALL"
-                            Dim args As New SendEventArgsClsSrv(31, c(1).Trim(""""))
+                            Dim args As New SendEventArgsClsSrv(31, InWorkFolder(c(1)))
                             RaiseEvent ClientsParameterFileLoad(Me, args)
 
                             Select Case args.Res
@@ -1383,7 +1395,7 @@ Public Class clsTCPservice
                         Case "CALIB"
                             Rep = "NO;? PARAM_SAVE : " + c(0) + " To " + c(1)
                         Case "ALL"
-                            Dim args As New SendEventArgsClsSrv(31, c(1).Trim(""""))
+                            Dim args As New SendEventArgsClsSrv(31, InWorkFolder(c(1)))
                             RaiseEvent ClientsParameterFileSave(Me, args)
                             Select Case args.Res
                                 Case SendEventArgsClsSrv.enResult.OK
@@ -1404,7 +1416,7 @@ Public Class clsTCPservice
                         Case "CALIB"
                             Rep = "NO; PARAM_PRINT : " + c(0) + " To " + c(1)
                         Case "ALL"
-                            Dim args As New SendEventArgsClsSrv(31, c(1).Trim(""""))
+                            Dim args As New SendEventArgsClsSrv(31, InWorkFolder(c(1)))
 
                             RaiseEvent ClientsParameterPrint(Me, args)
                             Select Case args.Res
@@ -1425,8 +1437,9 @@ Public Class clsTCPservice
                         Case "BOOT"
                             Rep = "OK; PROG_UPDATE : " + c(0) + " From " + c(1)
                         Case "PROGRAM"
-                            RaiseEvent StartProgram(Me, New SendEventArgsClsSrvPrm(c(1).Trim("""")))
-                            Rep = "OK; PROG_UPDATE : " + c(0) + " From " + c(1)
+                            Dim args As New SendEventArgsClsSrvPrm(InWorkFolder(c(1)))
+                            RaiseEvent StartProgram(Me, args)
+                            Rep = If(args.Res, "OK; ", "NO; ") + "PROG_UPDATE : " + c(0) + " From " + c(1)
                         Case Else
                             Rep = "NO; PROG_UPDATE : " + c(0) + " = FAILED !"
                     End Select

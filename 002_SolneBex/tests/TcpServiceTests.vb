@@ -87,6 +87,10 @@ Public Class TcpServiceTests
         Assert.StartsWith("OK;", Send("WRITE_PARAMETER : CRef0Pmin= 500; RAW"))
         Assert.Equal("OK; CRef0Pmin = 500; RAW", Send("Read_Parameter : CRef0Pmin; RAW"))
         Assert.Contains("CRef0Pmin = 500", BoardStandIn.Log)
+        ' With no current cell in the grid the written parameter still reaches the board.
+        Ui(Sub() Main.CrlParam_All.DGW_Param.CurrentCell = Nothing)
+        Assert.StartsWith("OK;", Send("WRITE_PARAMETER : CRef0Pmin= 460; RAW"))
+        Assert.Contains("CRef0Pmin = 460", BoardStandIn.Log)
         Assert.Equal("NO; NoSuchPar = ????; ", Send("Read_Parameter : NoSuchPar"))
     End Sub
 
@@ -109,6 +113,9 @@ Public Class TcpServiceTests
         Assert.StartsWith("OK; PARAM_SAVE", Send("PARAM_SAVE : ALL = """ & file & """"))
         Assert.True(IO.File.Exists(file))
         Assert.StartsWith("OK; PARAM_LOAD", Send("PARAM_LOAD : ALL = """ & file & """"))
+        ' A file outside the working folder is refused.
+        Assert.StartsWith("NO;", Send("PARAM_SAVE : ALL = ""../outside.amt"""))
+        Assert.False(IO.File.Exists(Path.Combine(WorkDir, "..", "outside.amt")))
         Assert.Equal("NO; WRONG COMMAND OR FORMAT", Send("NO_SUCH_COMMAND : X"))
         ' Keywords are taken in any case.
         Assert.Equal("GET_PROTOCOL_REV = ""1.0""", Send("get_protocol_rev"))
@@ -151,6 +158,9 @@ Public Class TcpServiceTests
         Dim remote As New ClsServerConnection
         Assert.StartsWith("OK; VALVE_CONNECT;", remote.connect())
         Assert.Equal(-6000.0!, remote.Direct_RD_monitor(el))
+        ' A monitor the service does not know reads 0.
+        el.MonRowReq.Mon.Name = "NoSuchMonitor"
+        Assert.Equal(0.0!, remote.Direct_RD_monitor(el))
         Ui(Sub() Main.CrlMonitor.RemoveControl(el))
         Send("CMD : Reference.Cmd0 = 0; 0")
     End Sub
