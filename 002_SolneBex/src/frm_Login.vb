@@ -3,23 +3,30 @@ Partial Public Class frm_Login
 
   ''' <summary>
   ''' A name and password that match no pair do not reject the login. They set the USER level, and
-  ''' the form closes in every case. The comparisons are exact and case-sensitive.
+  ''' the form closes in every case. The comparisons are exact and case-sensitive; the passwords
+  ''' are kept only as SHA-256 hashes in the settings.
   ''' </summary>
   Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK.Click
     'Check login and password here
     'Show error message if authentication failed....example shown here....
 
-    If UsernameTextBox.Text = "Developer" And PasswordTextBox.Text = "<PASSWORD_A>" Then
+    If UsernameTextBox.Text = "Developer" And Hash(PasswordTextBox.Text) = My.Settings.DeveloperPasswordHash Then
       FrmMain.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.DEVELOPER)
-    ElseIf UsernameTextBox.Text = "Factory" And PasswordTextBox.Text = "<PASSWORD_B>" Then
+    ElseIf UsernameTextBox.Text = "Factory" And Hash(PasswordTextBox.Text) = My.Settings.FactoryPasswordHash Then
       FrmMain.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.SERVICE)
-    ElseIf UsernameTextBox.Text = "Production" And PasswordTextBox.Text = "<PASSWORD_C>" Then
+    ElseIf UsernameTextBox.Text = "Production" And Hash(PasswordTextBox.Text) = My.Settings.ProductionPasswordHash Then
       FrmMain.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.PROD)
     Else
       FrmMain.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.USER)
     End If
     Me.Close()
   End Sub
+
+  Private Function Hash(ByVal password As String) As String
+    Using sha As New System.Security.Cryptography.SHA256Managed
+      Return BitConverter.ToString(sha.ComputeHash(System.Text.Encoding.UTF8.GetBytes(password))).Replace("-", "")
+    End Using
+  End Function
 
   ''' <summary>
   ''' Closes without calling setlevel, so the current level stays unchanged.
@@ -45,7 +52,7 @@ Partial Public Class frm_Login
 
   Private Sub Cbx_ShowUser_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Cbx_ShowUser.CheckedChanged
     If Cbx_ShowUser.Checked Then
-      Cbx_ShowUser.Text = "Developer  <PASSWORD_D>" & Chr(13) & "Production <PASSWORD_E>" & Chr(13) & "Factory     <PASSWORD_C>" & Chr(13) & "User         <PASSWORD_B>"
+      Cbx_ShowUser.Text = "Developer" & Chr(13) & "Production" & Chr(13) & "Factory" & Chr(13) & "User"
     Else
       Cbx_ShowUser.Text = "Show Users"
     End If

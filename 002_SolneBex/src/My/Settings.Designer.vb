@@ -43,6 +43,33 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("10DFC89E4EDD486AA26B9C0EE8921E5DBFFBA7A9A219E4E15E29B1A5AEBB9801")>  _
+        Public ReadOnly Property DeveloperPasswordHash() As String
+            Get
+                Return CType(Me("DeveloperPasswordHash"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("47798612A8E7C35D3A248A80E7B8FC085C042F7B2B03D88AF1065CE12032C0DD")>  _
+        Public ReadOnly Property FactoryPasswordHash() As String
+            Get
+                Return CType(Me("FactoryPasswordHash"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("BD91D91474A4542D07EB98A6F06B30A3299AEB71598A03B68F3F2E8680814AC5")>  _
+        Public ReadOnly Property ProductionPasswordHash() As String
+            Get
+                Return CType(Me("ProductionPasswordHash"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
