@@ -877,7 +877,8 @@ Public Class clsHwCom_Mem_cMemRow
     End Sub
     ''' <summary>
     ''' FormatData must run first, because m_Buffer is what gets transmitted. Returns False only for
-    ''' empty program or EEPROM rows, and True once the device acknowledges.
+    ''' empty program or EEPROM rows, and True once the device acknowledges; a row still not
+    ''' acknowledged after three sends throws, so the update stops and reports it.
     ''' </summary>
     Public Function SendData(ByVal hwcom As ClsHwCom) As Boolean
         Dim cmd() As Byte = New Byte(4) {}
@@ -889,10 +890,12 @@ Public Class clsHwCom_Mem_cMemRow
         End If
 
         rdata(0) = 0
+        Dim tries As Integer = 0
         ' The whole command and data are resent until the first reply byte is 1, the COMMAND_ACK
-        ' value. There is no attempt limit, so a device that never acknowledges keeps this loop
-        ' running.
+        ' value, at most three times.
         While rdata(0) <> 1
+            tries += 1
+            If tries > 3 Then Throw New TimeoutException("Row " & m_RowNumber & " not acknowledged")
             If m_eType = eType.Program Then
                 cmd(0) = COMMAND_WRITE_PM
                 ' The address goes out as 3 bytes, low byte first, so bits above 23 are not sent.

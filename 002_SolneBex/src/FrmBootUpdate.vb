@@ -125,6 +125,10 @@ Public Class FrmBootUpdate
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        vCom.Btl_EraseEEData()
+        Try
+            vCom.Btl_EraseEEData()
+        Catch ex As Exception
+            Rich_MsgList.AppendText("EE data erase failed: " & ex.Message & Environment.NewLine)
+        End Try
     End Sub
 End Class

@@ -141,6 +141,19 @@ Public Class FirmwareTests
         Assert.EndsWith("Reading HexFile" & vbLf & message & vbLf, msgs.Replace(vbCr, ""))
     End Sub
 
+    ''' <summary>A row the device never acknowledges is sent three times, then the send stops.</summary>
+    <Fact>
+    Public Sub ARowNeverAcknowledgedEndsTheSend()
+        Dim demo As New ClsHwCom
+        demo.OpenCom(Nothing, True)
+        Dim r As New Row(Row.eType.Program, 0, 3, ClsHwCom.eFamily.dsPIC33E)
+        r.InsertData(CUInt(r.RecordAddress()), "1234")
+        r.FormatData()
+        Dim sending = Task.Run(Function() Record.Exception(Function() r.SendData(demo)))
+        Assert.True(sending.Wait(10000), "the send ends")
+        Assert.IsType(Of TimeoutException)(sending.Result)
+    End Sub
+
     ''' <summary>A row's first address and its span of word addresses: program rows by family, EEPROM 16 words, config 1.</summary>
     <Theory>
     <InlineData(Row.eType.Program, ClsHwCom.eFamily.dsPIC30F, 3, 192, 64)>
