@@ -98,12 +98,11 @@ Public Class CrlComm
     ''' </summary>  
     Public Sub AppSetting(ByVal AppSet As ClsStoreApp_Com)
         Try
-            ' The list is sorted by name, so a saved index picks whatever port now sits at that
-            ' position. An index out of range throws, after the autoconnect settings above have
-            ' been restored.
+            ' The saved port number picks its port wherever it now sits in the list; a port no
+            ' longer listed leaves none selected.
             Chk_Autoconnect.Checked = AppSet.AutoDiscovery
             _StateReqConn = AppSet.AutoDiscovery
-            Me.cboCOM.SelectedIndex = AppSet.ComComNum
+            Me.cboCOM.SelectedItem = Me.cboCOM.Items.Cast(Of ComboItem).FirstOrDefault(Function(c) c.Code = AppSet.ComComNum)
         Catch ex As Exception
 
         End Try
@@ -113,8 +112,8 @@ Public Class CrlComm
     ''' write app setting
     ''' </summary>  
     Public Sub AppSettingUpdate(ByVal AppSet As ClsStoreApp_Com)
-        ' This saves the list position, not the port number.
-        AppSet.ComComNum = Me.cboCOM.SelectedIndex
+        ' This saves the port number (7 for COM7), not the list position.
+        AppSet.ComComNum = If(Me.cboCOM.SelectedItem Is Nothing, -1, Me.cboCOM.SelectedItem.code)
         AppSet.AutoDiscovery = Chk_Autoconnect.Checked
     End Sub
 

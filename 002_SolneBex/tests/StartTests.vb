@@ -88,6 +88,9 @@ Public Class StartTests
                End Sub)
             Assert.Equal(p.Item3, Ui(Function() Main.Ctlr_Userlevel_Main.UserLevel))
         Next
+        ' The program's file holds no password.
+        Dim program = Text.Encoding.Unicode.GetString(File.ReadAllBytes(GetType(frm_Login).Assembly.Location))
+        Assert.All(pairs.Take(3), Sub(p) Assert.DoesNotContain(p.Item2, program))
         ' The level handlers show the controls of the level: the factory login shows the factory boxes.
         SetLevel(Ctlr_Userlevel.enUI_Level.SERVICE)
         Assert.True(Ui(Function() Main.CrlParam_All.Ckb_Factory.Visible AndAlso Not Main.GroupBox_Prod_Fnt.Visible))
@@ -118,6 +121,18 @@ Public Class StartTests
         Assert.True(Ui(Function() Main.CrlComm.Chk_Autoconnect.Checked))
         Assert.Equal("120", Ui(Function() Main.CltTrace.Txb_Time.Text))
         Ui(Sub() Main.CrlComm.Chk_Autoconnect.Checked = False)
+        ' The saved port is found again after another port is listed ahead of it.
+        BoardStandIn.Start()
+        SerialLinkTests.SelectPort("COM7")
+        Ui(Sub() Main.FileMan.StoreConfig())
+        File.WriteAllText(Path.Combine(WorkDir, "COM5"), "")
+        Try
+            SerialLinkTests.SelectPort("COM5")
+            Ui(Sub() Main.FileMan.LoadConfig())
+            Assert.Equal("Serial port (COM7)", Ui(Function() Main.CrlComm.cboCOM.Text))
+        Finally
+            File.Delete(Path.Combine(WorkDir, "COM5"))
+        End Try
     End Sub
 
     <Fact>
