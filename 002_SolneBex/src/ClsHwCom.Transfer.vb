@@ -231,9 +231,9 @@ Partial Public Class ClsHwCom
                 VarConvert = Val4Int
             Case en_CfgVarType.FRM_VAR_TP_UCHAR, en_CfgVarType.FRM_VAR_TP_UINT, en_CfgVarType.FRM_VAR_TP_ULONG, en_CfgVarType.E_CFG_UINT32_MIN_MAX
                 ' All four unsigned types always read four bytes, so the buffer must hold four
-                ' bytes from offset even for UINT8. CInt throws OverflowException when the
-                ' unsigned result is 0x80000000 or more.
-                Val4Int = CInt(Convert.ToUInt32(RxBuf(i + 0)) << 0 Or Convert.ToUInt32(RxBuf(i + 1)) << 8 Or Convert.ToUInt32(RxBuf(i + 2)) << 16 Or Convert.ToUInt32(RxBuf(i + 3)) << 24)
+                ' bytes from offset even for UINT8. The 32 bits are kept as they are in the Integer
+                ' the monitor and trace values are held in, so 0x80000000 or more reads negative.
+                Val4Int = Convert.ToInt32(RxBuf(i + 0)) << 0 Or Convert.ToInt32(RxBuf(i + 1)) << 8 Or Convert.ToInt32(RxBuf(i + 2)) << 16 Or Convert.ToInt32(RxBuf(i + 3)) << 24
                 VarConvert = Val4Int
             Case Else
                 ' Unknown types also return a zeroed scale structure.

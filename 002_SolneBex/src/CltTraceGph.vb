@@ -225,9 +225,9 @@ Public Class CltTraceGph
                 If Single.IsNaN(CSng(mMax)) Or Single.IsNaN(CSng(mMin)) Then
                     mStep = 0.2
                 Else
-                    ' The step is rounded to a whole number: max 5 and min 0 give 0.83, which
-                    ' becomes 1.
-                    mStep = Convert.ToInt32((Math.Abs(mMax) - Math.Abs(mMin)) / 6.0)
+                    ' The step is a sixth of the range, rounded to a whole number: max 5 and min 0
+                    ' give 0.83, which becomes 1; -10 to 10 gives 3.
+                    mStep = Convert.ToInt32((mMax - mMin) / 6.0)
                 End If
             Catch ex As Exception
                 mMin = 0.0
@@ -503,9 +503,9 @@ Public Class CltTraceGph
         Ckb_Autoscale.Checked = False
         If Txb_Max.Text = "" Then
         ElseIf IsNumeric(Txb_Max.Text) Then
-            ' Txb_Min must also be numeric. A max below min is replaced by min + 1, so min 3 gives
-            ' 4.
-            If Convert.ToDouble(Txb_Max.Text) < Convert.ToDouble(Txb_Min.Text) Then
+            ' A max below a numeric min is replaced by min + 1, so min 3 gives 4. With the min box
+            ' empty the scale is applied as it is.
+            If IsNumeric(Txb_Min.Text) AndAlso Convert.ToDouble(Txb_Max.Text) < Convert.ToDouble(Txb_Min.Text) Then
                 MsgBox("Data error, verify parameters", MsgBoxStyle.Critical)
                 Txb_Max.Text = CStr(CDbl(Txb_Min.Text) + 1.0)
             Else
@@ -518,8 +518,8 @@ Public Class CltTraceGph
         Ckb_Autoscale.Checked = False
         If Txb_Min.Text = "" Then
         ElseIf IsNumeric(Txb_Min.Text) Then
-            ' A min above max is replaced by max - 1.
-            If Convert.ToDouble(Txb_Max.Text) < Convert.ToDouble(Txb_Min.Text) Then
+            ' A min above a numeric max is replaced by max - 1.
+            If IsNumeric(Txb_Max.Text) AndAlso Convert.ToDouble(Txb_Max.Text) < Convert.ToDouble(Txb_Min.Text) Then
                 MsgBox("Data error, verify parameters", MsgBoxStyle.Critical)
                 Txb_Min.Text = CStr(CDbl(Txb_Max.Text) - 1.0)
             Else

@@ -159,6 +159,14 @@ Public Class MonitorTests
                t.Ckb_Autoscale.Checked = False
            End Sub)
         Assert.Equal(5000.0, Ui(Function() t.Cht_Sample.ChartAreas(0).AxisY.Maximum))
+        Assert.Equal(1667.0, Ui(Function() t.Cht_Sample.ChartAreas(0).AxisY.Interval))
+        ' With the min box empty, leaving the max box applies the new max.
+        Ui(Sub()
+               t.Txb_Min.Text = ""
+               t.Txb_Max.Text = "6000"
+               Raise(t.Txb_Max, "OnLeave", EventArgs.Empty)
+           End Sub)
+        Assert.Equal(6000.0, Ui(Function() t.Cht_Sample.ChartAreas(0).AxisY.Maximum))
         Dim inDialog = WithDialog(Of Form_Trace, Boolean)(Sub() t.Btn_Zoom.PerformClick(), Function(f) Descendants(f).Contains(t))
         Assert.True(inDialog, "zoom")
         Assert.Same(Main, Ui(Function() t.Parent))
