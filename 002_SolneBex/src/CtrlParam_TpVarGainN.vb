@@ -193,11 +193,10 @@ Public Class CtrlParam_TpVarGainN
 
         ' Splits 200 drawing steps between the two sides in proportion to their spans, rounded to
         ' Integer. Example: refs -4000, 0 and 5000 give SpanN 4000 and SpanP 5000, so NstepN =
-        ' 88.9 → 89 and NstepP = 111.1 → 111. If all three refs are equal, the Single division
-        ' yields NaN and the conversion to Integer throws.
-        NstepN = 200 * Error_SpanN / (Error_SpanN + Error_SpanP)
+        ' 88.9 → 89 and NstepP = 111.1 → 111. If all three refs are equal, each side gets 100.
+        NstepN = If(Error_SpanN + Error_SpanP = 0, 100, 200 * Error_SpanN / (Error_SpanN + Error_SpanP))
 
-        NstepP = 200 * Error_SpanP / (Error_SpanN + Error_SpanP)
+        NstepP = If(Error_SpanN + Error_SpanP = 0, 100, 200 * Error_SpanP / (Error_SpanN + Error_SpanP))
 
     End Sub
 
@@ -1180,6 +1179,8 @@ Public Class CtrlParam_TpVarGainN
     Private Function FindObject(ByVal xPos As Double, ByVal yPos As Double)
         Dim approx As Integer = 5
 
+        ' A click that hits no handle, or a reference point other than a midpoint, moves nothing.
+        objectToMove.foundedOnject = variablesToControl.none
         For Each p In Cht_Gain.Series
             For i = 0 To p.Points.Count - 1
                 Dim yDelta As Integer = (approx * Math.Abs(Cht_Gain.ChartAreas.Item(0).AxisY.Maximum - Cht_Gain.ChartAreas.Item(0).AxisY.Minimum)) / 100
@@ -1236,18 +1237,18 @@ Public Class CtrlParam_TpVarGainN
                             If RefPointN_X.Length > 6 Then
                                 If i = 3 Then
                                     objectToMove.foundedOnject = variablesToControl.vnpoint
-                                    objectToMove.minimum = -NstepN
+                                    objectToMove.minimum = -MAX_VPOINT_VAL
                                     objectToMove.maximum = 0
                                 ElseIf i = 10 Then
                                     objectToMove.foundedOnject = variablesToControl.vppoint
                                     objectToMove.minimum = 0
-                                    objectToMove.maximum = NstepP
+                                    objectToMove.maximum = MAX_VPOINT_VAL
                                 End If
                             Else
                                 If i = 3 Then
                                     objectToMove.foundedOnject = variablesToControl.vppoint
                                     objectToMove.minimum = 0
-                                    objectToMove.maximum = NstepP
+                                    objectToMove.maximum = MAX_VPOINT_VAL
                                 End If
                             End If
 
@@ -1305,7 +1306,7 @@ Public Class CtrlParam_TpVarGainN
             Case variablesToControl.vppoint
                 Return VPpoint
             Case variablesToControl.vnpoint
-                Return -VNpoint
+                Return VNpoint
             Case variablesToControl.gain_max
                 Return Gain_Max
             Case variablesToControl.gain_pmin
@@ -1325,9 +1326,10 @@ Public Class CtrlParam_TpVarGainN
 
     ''' <summary>
     ''' While dragging, the cursor value is clamped to the limits of the found object and applied
-    ''' with send False. The boxes and chart update, but ValChange is not raised. Math.Abs is
-    ''' applied, so a position below zero is stored as its magnitude. This is how the N-side point,
-    ''' found at negative X, arrives as a positive percentage.
+    ''' with send False. The boxes and chart update, but ValChange is not raised. A midpoint's X is
+    ''' first turned into percent of its side's span from the centre, negative on the N side.
+    ''' Math.Abs is applied, so a position below zero is stored as its magnitude. This is how the
+    ''' N-side point arrives as a positive percentage.
     ''' </summary>
     Private Sub Cht_Gain_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Cht_Gain.MouseMove
         If Not mPreview Then
@@ -1339,6 +1341,7 @@ Public Class CtrlParam_TpVarGainN
                 Dim value As Double = Cht_Gain.ChartAreas.Item(0).CursorX.Position
                 Dim value2 As Double = Cht_Gain.ChartAreas.Item(0).CursorY.Position
                 If objectToMove.Direction = direction.horizontal Then
+                    value = 100 * (value - Error_Center) / IIf(value < Error_Center, Error_SpanN, Error_SpanP)
                     If value > objectToMove.maximum Then
                         Dim val As Integer = objectToMove.maximum
                         SetVariableToControl(Math.Abs(val), False)

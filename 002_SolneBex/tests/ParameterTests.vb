@@ -109,6 +109,57 @@ Public Class ParameterTests
     End Sub
 
     <Fact>
+    Public Sub DraggingTheGainCurvesMidpointSendsItsPercentage()
+        Dim ed = DirectCast(Edit("Gain_VarN"), CtrlParam_TpVarGainN)
+        Main.BeginInvoke(New Action(Sub() Main.CrlParam_All.Btn_Zoom.PerformClick()))
+        Assert.True(SpinWait.SpinUntil(Function() Ui(Function() Application.OpenForms.OfType(Of CtrlParam_TpVarGainN_Frm)().Any(Function(f) f.Visible)), 5000))
+        Dim area = Ui(Function() ed.Cht_Gain.ChartAreas(0))
+        ' The pixel nearest x; the chart takes a handle within 5 X units of the mouse.
+        Dim px = Function(x As Double) Enumerable.Range(CInt(area.AxisX.ValueToPixelPosition(x)) - 3, 7).OrderBy(Function(p) Math.Abs(area.AxisX.PixelPositionToValue(p) - x)).First()
+        Dim mouse = Sub(onMethod As String, x As Double, y As Double) Raise(ed.Cht_Gain, onMethod, New MouseEventArgs(MouseButtons.Left, 1, px(x), CInt(area.AxisY.ValueToPixelPosition(y)), 0))
+        ' References 1000, 5000 and 10000, gains 800 and 1000: the S curve's N midpoint at k % sits
+        ' at (5000 - 40 k, 900), put where a pixel falls; dragged to 2000 it is at 75 %.
+        Dim k = Ui(Function()
+                       ed.Cbx_NCurveType.SelectedIndex = 4
+                       Return Enumerable.Range(30, 40).First(Function(i) Math.Abs(area.AxisX.PixelPositionToValue(px(5000 - 40 * i)) - (5000 - 40 * i)) < 4)
+                   End Function)
+        Ui(Sub()
+               ed.Txb_NVpoint.Text = k.ToString
+               Raise(ed.Txb_NVpoint, "OnLeave", EventArgs.Empty)
+           End Sub)
+        Dim before = Sent()
+        Ui(Sub()
+               mouse("OnMouseDown", 5000 - 40 * k, 900)
+               mouse("OnMouseMove", 2000, 900)
+               mouse("OnMouseUp", 2000, 900)
+           End Sub)
+        Assert.Equal(75S, Ui(Function() ed.Ppar.Val_Var_VarGainN.NSide.y(1)))
+        Assert.Equal(before + 1, Sent())
+        ' A press on no handle, then a move, moves nothing.
+        Ui(Sub()
+               mouse("OnMouseDown", 8000, -900)
+               mouse("OnMouseMove", 3500, 900)
+               mouse("OnMouseUp", 3500, 900)
+           End Sub)
+        Assert.Equal("75", Ui(Function() ed.Txb_NVpoint.Text))
+        Ui(Sub() Application.OpenForms.OfType(Of CtrlParam_TpVarGainN_Frm)().First().Close())
+    End Sub
+
+    <Fact>
+    Public Sub AGainCurveWithEqualReferencesOpensItsEditor()
+        Ui(Sub()
+               Dim p = Main.CrlParam_All.SearchParam("Gain_VarN").Value
+               p.Val_Var_VarGainN.GLowerRef = 0
+               p.Val_Var_VarGainN.GIntermRef = 0
+               p.Val_Var_VarGainN.GUpperRef = 0
+               Main.CrlParam_All.ListClear()
+               Main.CrlParam_All.ListAddPar(p)
+           End Sub)
+        Assert.IsType(Of CtrlParam_TpVarGainN)(Edit("Gain_VarN"))
+        Reload()
+    End Sub
+
+    <Fact>
     Public Sub UpdateAllAndDownloadAllSendEveryRow()
         Dim rows = Ui(Function() Main.CrlParam_All.DGW_Param.Rows.Count)
         Dim before = Sent()
