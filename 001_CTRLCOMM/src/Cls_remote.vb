@@ -44,11 +44,10 @@ Public Class Cls_remote
                 serverStream.Read(inStream, 0, Math.Min(inStream.Length, ClientSocket.ReceiveBufferSize))
                 ReceivedData = System.Text.Encoding.ASCII.GetString(inStream, 0, inStream.Length)
             Catch ex As Exception
-
+                ' A failed exchange answers as a failed connect does.
+                ReceivedData = "not connect"
             End Try
 
-            ' If the exchange failed, this returns the previous reply, or Nothing if none arrived
-            ' yet.
             Return ReceivedData
         End Function
         Private Sub HandleReceivedDate(ByVal msg As String)

@@ -21,8 +21,8 @@ Public Class Form1
 
     Private Sub BtnSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSend.Click
         Try
-            ' Before the first Connect click stClient is Nothing; that exception, like any send
-            ' failure, is caught here and the reply box keeps its previous text.
+            ' Before the first Connect click stClient is Nothing; that exception is caught here and
+            ' the reply box keeps its previous text. A failed send shows "not connect".
             TextBox2.Text = Me.stClient.Direct_Cmd(Me.TextBox1.Text)
         Catch ex As Exception
         End Try

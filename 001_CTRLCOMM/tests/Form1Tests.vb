@@ -87,6 +87,9 @@ Public Class Form1Tests
                 f.Btn_ToClient.PerformClick()
                 Assert.Equal("not connect", f.LabelConn.Text)
                 Assert.Equal("not connect", f.TextBox2.Text)
+                ' A send without a connection shows the same, not an old or empty reply.
+                f.BtnSend.PerformClick()
+                Assert.Equal("not connect", f.TextBox2.Text)
             Finally
                 f.Close()
             End Try
