@@ -10,11 +10,12 @@ Partial Public Class frm_Login
     'Check login and password here
     'Show error message if authentication failed....example shown here....
 
-    If UsernameTextBox.Text = "Developer" And Hash(PasswordTextBox.Text) = My.Settings.DeveloperPasswordHash Then
+    Dim given As String = Hash(PasswordTextBox.Text)
+    If UsernameTextBox.Text = "Developer" And given = My.Settings.DeveloperPasswordHash Then
       FrmMain.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.DEVELOPER)
-    ElseIf UsernameTextBox.Text = "Factory" And Hash(PasswordTextBox.Text) = My.Settings.FactoryPasswordHash Then
+    ElseIf UsernameTextBox.Text = "Factory" And given = My.Settings.FactoryPasswordHash Then
       FrmMain.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.SERVICE)
-    ElseIf UsernameTextBox.Text = "Production" And Hash(PasswordTextBox.Text) = My.Settings.ProductionPasswordHash Then
+    ElseIf UsernameTextBox.Text = "Production" And given = My.Settings.ProductionPasswordHash Then
       FrmMain.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.PROD)
     Else
       FrmMain.Ctlr_Userlevel_Main.setlevel(Ctlr_Userlevel.enUI_Level.USER)
